@@ -518,7 +518,7 @@ Public Class clsSQLExec
         Public Shared Function getOutputHazardList() As DataTable
             gLogger.WriteInfo4StartMethod()
             Dim sqlCommand As clsDataCommand = getSqlCommand()
-            sqlCommand.Fill(My.Resources.GetOutputHazardList, Nothing)
+            sqlCommand.Fill(My.Resources.GetOutputHazardList)
             gLogger.WriteInfo4EndMethod()
             Return sqlCommand.Table
 
@@ -884,7 +884,7 @@ Public Class clsSQLExec
             gLogger.WriteInfo4StartMethod()
 
             Dim sqlCommand As clsDataCommand = getSqlCommand()
-            sqlCommand.Execute(My.Resources.UpdateDictionaryData, Nothing)
+            sqlCommand.Execute(My.Resources.UpdateDictionaryData)
 
 
             gLogger.WriteInfo4EndMethod()
@@ -898,7 +898,7 @@ Public Class clsSQLExec
             gLogger.WriteInfo4StartMethod()
 
             Dim sqlCommand As clsDataCommand = getSqlCommand()
-            sqlCommand.Execute(My.Resources.UpdateAutoComp, Nothing)
+            sqlCommand.Execute(My.Resources.UpdateAutoComp)
 
 
             gLogger.WriteInfo4EndMethod()
@@ -1135,7 +1135,7 @@ Public Class clsSQLExec
                 gLogger.WriteInfo4StartMethod()
 
                 Dim sqlCommand As clsDataCommand = getSqlCommand()
-                sqlCommand.Execute(My.Resources.CreateGroupItemCrossMatrix, Nothing)
+                sqlCommand.Execute(My.Resources.CreateGroupItemCrossMatrix)
 
 
                 gLogger.WriteInfo4EndMethod()
@@ -1146,7 +1146,7 @@ Public Class clsSQLExec
                 gLogger.WriteInfo4StartMethod()
 
                 Dim sqlCommand As clsDataCommand = getSqlCommand()
-                sqlCommand.Execute(My.Resources.CreateItemCrossMatrix, Nothing)
+                sqlCommand.Execute(My.Resources.CreateItemCrossMatrix)
 
 
                 gLogger.WriteInfo4EndMethod()
@@ -1161,7 +1161,7 @@ Public Class clsSQLExec
                 gLogger.WriteInfo4StartMethod()
 
                 Dim sqlCommand As clsDataCommand = getSqlCommand()
-                sqlCommand.Execute(My.Resources.AddColumnDiagramType_DeleteFlag, Nothing)
+                sqlCommand.Execute(My.Resources.AddColumnDiagramType_DeleteFlag)
 
 
                 gLogger.WriteInfo4EndMethod()
@@ -1172,7 +1172,7 @@ Public Class clsSQLExec
                 gLogger.WriteInfo4StartMethod()
 
                 Dim sqlCommand As clsDataCommand = getSqlCommand()
-                sqlCommand.Execute(My.Resources.AddColumnDiagramType_SystemDefaultPalette, Nothing)
+                sqlCommand.Execute(My.Resources.AddColumnDiagramType_SystemDefaultPalette)
 
 
                 gLogger.WriteInfo4EndMethod()
@@ -1188,7 +1188,7 @@ Public Class clsSQLExec
                 gLogger.WriteInfo4StartMethod()
 
                 Dim sqlCommand As clsDataCommand = getSqlCommand()
-                sqlCommand.Execute(My.Resources.CopyDefaultPalette2SystemDefaultPalette, Nothing)
+                sqlCommand.Execute(My.Resources.CopyDefaultPalette2SystemDefaultPalette)
 
 
                 gLogger.WriteInfo4EndMethod()

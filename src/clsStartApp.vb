@@ -125,7 +125,7 @@ Public Class clsStartApp
         gLogger.WriteInfo4StartMethod()
 
         ' 初回起動時対象プロダクト情報をデフォルトに戻す
-        clsRegistry.DistributeInfo.setTestFolder(gProductName, "")
+        ProDMCommonAddin.clsRegistry.DistributeInfo.setTestFolder(gProductName, "")
 
         ' The handler is removed so the reset runs only once.
         RemoveHandler Application.ApplicationExit, AddressOf Application_ApplicationExit

@@ -1,0 +1,6 @@
+''' <summary>
+''' キャンセルボタン。クリックで自フォームを閉じる
+''' </summary>
+Public Class cmpButtonCancel
+    Inherits ProDMCommonAddin.cmpButtonCancel
+End Class

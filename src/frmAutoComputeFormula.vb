@@ -1,0 +1,3 @@
+Public Class frmAutoComputeFormula
+    Public Property ItemData As DataRow
+End Class

@@ -1,0 +1,3 @@
+Public Class frmChangeDisplayOrder
+    Public Property ItemData As DataRow
+End Class

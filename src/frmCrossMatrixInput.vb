@@ -1,0 +1,3 @@
+Public Class frmCrossMatrixInput
+    Public Property ItemData As DataRow
+End Class

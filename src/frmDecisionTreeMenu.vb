@@ -1,0 +1,2 @@
+Public Class frmDecisionTreeMenu
+End Class

@@ -1,0 +1,2 @@
+Public Class frmDictionary
+End Class

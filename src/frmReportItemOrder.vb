@@ -1,0 +1,3 @@
+Public Class frmReportItemOrder
+    Public Property ExcelFileName As String
+End Class

@@ -1,0 +1,2 @@
+Public Class frmReportSettings
+End Class

@@ -1,0 +1,3 @@
+Public Class frmSelectExtClass
+    Public Property ItemData As DataRow
+End Class

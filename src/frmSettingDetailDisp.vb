@@ -1,0 +1,3 @@
+Public Class frmSettingDetailDisp
+    Public Property GroupShapeData As DataRow
+End Class

@@ -1,0 +1,3 @@
+Public Class frmShapeMemo
+    Public Property ItemData As DataRow
+End Class

@@ -1,0 +1,3 @@
+Public Class frmShapeTabAndExtClass
+    Public Property ItemData As DataRow
+End Class

@@ -1,0 +1,126 @@
+Imports System.Reflection
+Imports Microsoft.Win32
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Sets the program up as clsStartApp does (shipped settings, logger, default configuration
+''' extracted, gDa connected) in a throwaway config folder, and answers the program's message boxes.
+''' </summary>
+Public Class AppHarness
+
+    ''' <summary>Texts of the message boxes the program showed.</summary>
+    Public Shared ReadOnly Messages As New List(Of String)
+    ''' <summary>Answers for the next question boxes (True = Yes/OK); Yes when empty.</summary>
+    Public Shared ReadOnly Answers As New Queue(Of Boolean)
+    Private Shared ReadOnly pDialogActions As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private Shared pTimer As Timer
+    Private Shared pLogConfigured As Boolean
+
+    ''' <summary>A fresh HOME-like config folder and a clean registry, then the start-up steps.</summary>
+    Public Shared Sub StartFresh(Optional p_strProduct As String = "BPR")
+        Stop_()
+        Dim strHome As String = Path.Combine(Path.GetTempPath(), "prodm-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(strHome)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", strHome)
+        Registry.CurrentUser.DeleteSubKeyTree("Software\VB and VBA Program Settings\ProDMAdministratorkit_" & p_strProduct, False)
+        ProDMCommonAddin.clsRegistry.DistributeInfo.setTestFolder(p_strProduct, "")
+        Start(p_strProduct)
+    End Sub
+
+    ''' <summary>The start-up steps of clsStartApp.startApplication up to the main menu.</summary>
+    Public Shared Sub Start(Optional p_strProduct As String = "BPR")
+        Stop_()
+        Messages.Clear()
+        Answers.Clear()
+        pDialogActions.Clear()
+        gProductName = p_strProduct
+        clsRegistry.APPNAME_SUB = p_strProduct
+        log4net.Config.XmlConfigurator.Configure(New FileInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Log4net_" & p_strProduct & ".config")))
+        gLogger = New clsLogger
+        gCommon = New ProDMCommon.clsCommon
+        gSe = New ConfigSetting("Settings_" & p_strProduct & ".xml", "")
+        ' %exeDir% is the test host's folder here: point the files beside the program at this folder
+        For Each strName As String In {"DefaultDistFile", "DicExcelFileTemplate"}
+            gSe(strName) = CStr(gSe(strName)).Replace(Application.StartupPath, AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c))
+        Next
+        Localize = New ConfigSetting("Localize.xml", "")
+        ControlInputLength = New ConfigSetting("ControlInputLength.xml", "")
+        ControlImeMode = New ConfigSetting("ControlImeMode.xml", "")
+        WatchDialogs()
+        Try
+            GetType(clsStartApp).GetMethod("copyConfigData", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+        gDa = New clsDataAccess(gSe.DBProvider)
+        gDa.LoggerProvIDer = gLogger
+        gDa.Connect(gSe.DBConnString)
+    End Sub
+
+    ''' <summary>Closes every open form and the connection.</summary>
+    Public Shared Sub Stop_()
+        For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList
+            objForm.Dispose()
+        Next
+        If gDa IsNot Nothing Then
+            Try
+                gDa.Disconnect()
+            Catch
+            End Try
+            gDa = Nothing
+        End If
+    End Sub
+
+    ''' <summary>Runs p_action on the next shown form of type T (e.g. a dialog opened with ShowDialog).</summary>
+    Public Shared Sub OnDialog(Of T As Form)(p_action As Action(Of T))
+        pDialogActions.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) p_action(CType(f, T))))
+    End Sub
+
+    ''' <summary>Starts the timer that answers message boxes and runs the dialog actions.</summary>
+    Public Shared Sub WatchDialogs()
+        If pTimer IsNot Nothing Then Return
+        pTimer = New Timer With {.Interval = 30}
+        AddHandler pTimer.Tick, AddressOf onTick
+        pTimer.Start()
+    End Sub
+
+    Private Shared Sub onTick(sender As Object, e As EventArgs)
+        For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Not objForm.Visible Then Continue For
+            If objForm.GetType.Name = "MessageBoxForm" Then
+                Dim fld As FieldInfo = objForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Messages.Add(CStr(fld.GetValue(objForm)))
+                Dim blAnswer As Boolean = If(Answers.Count > 0, Answers.Dequeue(), True)
+                Dim objButtons = objForm.Controls.OfType(Of Button).ToList
+                Dim objResult As DialogResult = If(blAnswer, DialogResult.Yes, DialogResult.No)
+                If Not objButtons.Any(Function(b) b.DialogResult = objResult) Then objResult = If(blAnswer, DialogResult.OK, DialogResult.Cancel)
+                objForm.DialogResult = objResult
+                Return
+            End If
+            Dim intIndex As Integer = pDialogActions.FindIndex(Function(kv) kv.Key Is objForm.GetType)
+            If intIndex >= 0 AndAlso objForm.Modal Then
+                Dim objAction As Action(Of Form) = pDialogActions(intIndex).Value
+                pDialogActions.RemoveAt(intIndex)
+                objAction(objForm)
+                Return
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Pumps messages until p_fncDone or the time-out.</summary>
+    Public Shared Sub WaitUntil(p_fncDone As Func(Of Boolean), Optional p_intMs As Integer = 5000)
+        Dim dtEnd As Date = Now.AddMilliseconds(p_intMs)
+        While Not p_fncDone() AndAlso Now < dtEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>Runs a query on the connected database.</summary>
+    Public Shared Function Query(p_strSql As String) As DataTable
+        Dim cmd As clsDataCommand = gDa.CreateCommand()
+        cmd.Fill(p_strSql)
+        Return cmd.Table
+    End Function
+End Class

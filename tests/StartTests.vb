@@ -1,0 +1,75 @@
+''' <summary>Issue "Build, start and CI": start-up, main menu, test mode.</summary>
+Public Class StartTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        AppHarness.Stop_()
+    End Sub
+
+    <Fact>
+    Public Sub FirstStartExtractsDefaultsAndShowsLocalizedMenu()
+        AppHarness.StartFresh("BPR")
+        Assert.True(File.Exists(Path.Combine(gSe.AdminKitConfigFolder, "definition.db3")))
+        Assert.NotEqual("", clsRegistry.getValue("StartApp", "FirstImportDate", "", False))
+        Assert.True(AppHarness.Query("SELECT * FROM GroupShape").Rows.Count > 0)
+
+        Dim frm As New frmMainMenu
+        frm.Show()
+        Assert.Equal("管理者キット メインメニュー", frm.Text)
+        Assert.Equal("図形グループ別項目", frm.cmdGroupeShapeList.Text)
+        Assert.Equal("BPR " & gSe("DisplayProductVersion").ToString, frm.lblAppVersionNo.Text)
+        Assert.False(frm.cmdShapeList.Visible)
+        Assert.False(frm.cmdDecTreeMainte.Visible)
+
+        ' a second start keeps the configuration
+        AppHarness.Query("UPDATE GroupShape SET Name = 'kept' WHERE Id = 0")
+        AppHarness.Start("BPR")
+        Assert.Equal("kept", AppHarness.Query("SELECT Name FROM GroupShape WHERE Id = 0").Rows(0)(0))
+
+        ' End closes the program's menu
+        frm = New frmMainMenu
+        frm.Show()
+        frm.cmdEnd.PerformClick()
+        Assert.False(frm.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub HaccpMenuOffersShapeListAndDecisionTree()
+        AppHarness.StartFresh("HACCP")
+        Dim frm As New frmMainMenu
+        frm.Show()
+        Assert.True(frm.cmdShapeList.Visible)
+        Assert.True(frm.cmdDecTreeMainte.Visible)
+        Assert.Equal("HACCP " & gSe("DisplayProductVersion").ToString, frm.lblAppVersionNo.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TestModeSwitchesOnAndOffAndEndResetsIt()
+        AppHarness.StartFresh("BPR")
+        Dim frm As New frmMainMenu
+        frm.Show()
+        Assert.False(frm.lblTestModeOn.Visible)
+
+        AppHarness.Answers.Enqueue(True)
+        frm.cmdSwitchTestMode.PerformClick()
+        Assert.True(frm.lblTestModeOn.Visible)
+        Assert.True(ProDMCommonAddin.clsRegistry.DistributeInfo.isTestMode("BPR"))
+
+        ' declined: nothing changes
+        AppHarness.Answers.Enqueue(False)
+        frm.cmdSwitchTestMode.PerformClick()
+        Assert.True(frm.lblTestModeOn.Visible)
+
+        AppHarness.Answers.Enqueue(True)
+        frm.cmdSwitchTestMode.PerformClick()
+        Assert.False(frm.lblTestModeOn.Visible)
+        Assert.False(ProDMCommonAddin.clsRegistry.DistributeInfo.isTestMode("BPR"))
+
+        ' ending the program resets test mode
+        AppHarness.Answers.Enqueue(True)
+        frm.cmdSwitchTestMode.PerformClick()
+        Assert.True(ProDMCommonAddin.clsRegistry.DistributeInfo.isTestMode("BPR"))
+        GetType(clsStartApp).GetMethod("Application_ApplicationExit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {Nothing, EventArgs.Empty})
+        Assert.False(ProDMCommonAddin.clsRegistry.DistributeInfo.isTestMode("BPR"))
+    End Sub
+End Class
