@@ -2,6 +2,7 @@
 Partial Class frmGroupTabAndExtClass
     Inherits ProDMAdminkit.cmpFormBaseAdminKit
 
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
@@ -13,29 +14,71 @@ Partial Class frmGroupTabAndExtClass
         End Try
     End Sub
 
+    'Windows フォーム デザイナーで必要です。
     Private components As System.ComponentModel.IContainer
 
+    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
+    'Windows フォーム デザイナーを使用して変更できます。  
+    'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.uctShapeGroupName = New ProDMAdminkit.uctItemLabelAndText()
+        Me.uctItemName = New ProDMAdminkit.uctItemLabelAndText()
+        Me.uctItemAttribute = New ProDMAdminkit.uctItemAttribute()
+        Me.cmdOk = New System.Windows.Forms.Button()
         Me.cmdCancel = New ProDMAdminkit.cmpButtonCancel()
         Me.SuspendLayout()
+        '
+        'uctShapeGroupName
+        '
+        Me.uctShapeGroupName.Location = New System.Drawing.Point(12, 12)
+        Me.uctShapeGroupName.Name = "uctShapeGroupName"
+        Me.uctShapeGroupName.Size = New System.Drawing.Size(360, 30)
+        Me.uctShapeGroupName.TabIndex = 0
+        '
+        'uctItemName
+        '
+        Me.uctItemName.Location = New System.Drawing.Point(12, 48)
+        Me.uctItemName.Name = "uctItemName"
+        Me.uctItemName.Size = New System.Drawing.Size(360, 30)
+        Me.uctItemName.TabIndex = 1
+        '
+        'uctItemAttribute
+        '
+        Me.uctItemAttribute.Location = New System.Drawing.Point(12, 84)
+        Me.uctItemAttribute.Name = "uctItemAttribute"
+        Me.uctItemAttribute.Size = New System.Drawing.Size(150, 51)
+        Me.uctItemAttribute.TabIndex = 2
+        '
+        'cmdOk
+        '
+        Me.cmdOk.Location = New System.Drawing.Point(216, 146)
+        Me.cmdOk.Name = "cmdOk"
+        Me.cmdOk.Size = New System.Drawing.Size(75, 25)
+        Me.cmdOk.TabIndex = 3
+        Me.cmdOk.Text = "OK"
+        Me.cmdOk.UseVisualStyleBackColor = True
         '
         'cmdCancel
         '
         Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.cmdCancel.Location = New System.Drawing.Point(297, 226)
+        Me.cmdCancel.Location = New System.Drawing.Point(297, 146)
         Me.cmdCancel.Name = "cmdCancel"
         Me.cmdCancel.Size = New System.Drawing.Size(75, 25)
-        Me.cmdCancel.TabIndex = 0
+        Me.cmdCancel.TabIndex = 4
         Me.cmdCancel.Text = "Cancel"
         Me.cmdCancel.UseVisualStyleBackColor = True
         '
         'frmGroupTabAndExtClass
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
         Me.CancelButton = Me.cmdCancel
-        Me.ClientSize = New System.Drawing.Size(384, 261)
+        Me.ClientSize = New System.Drawing.Size(384, 181)
+        Me.Controls.Add(Me.uctShapeGroupName)
+        Me.Controls.Add(Me.uctItemName)
+        Me.Controls.Add(Me.uctItemAttribute)
+        Me.Controls.Add(Me.cmdOk)
         Me.Controls.Add(Me.cmdCancel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
@@ -44,7 +87,12 @@ Partial Class frmGroupTabAndExtClass
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "frmGroupTabAndExtClass"
         Me.ResumeLayout(False)
+
     End Sub
 
+    Friend WithEvents uctShapeGroupName As ProDMAdminkit.uctItemLabelAndText
+    Friend WithEvents uctItemName As ProDMAdminkit.uctItemLabelAndText
+    Friend WithEvents uctItemAttribute As ProDMAdminkit.uctItemAttribute
+    Friend WithEvents cmdOk As System.Windows.Forms.Button
     Friend WithEvents cmdCancel As ProDMAdminkit.cmpButtonCancel
 End Class
