@@ -14,4 +14,13 @@ Public Class cmpFormBaseAdminKit
         End If
         MyBase.OnLoad(e)
     End Sub
+
+    ''' <summary>
+    ''' The screens disable themselves while working and close at the end. Windows closes a disabled
+    ''' form; Mono drops WM_CLOSE while it is disabled, so it is enabled first.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg = &H10 AndAlso Not Me.Enabled Then Me.Enabled = True
+        MyBase.WndProc(m)
+    End Sub
 End Class

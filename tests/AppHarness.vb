@@ -20,6 +20,7 @@ Public Class AppHarness
     ''' <summary>A fresh HOME-like config folder and a clean registry, then the start-up steps.</summary>
     Public Shared Sub StartFresh(Optional p_strProduct As String = "BPR")
         Stop_()
+        Answers.Clear()
         Dim strHome As String = Path.Combine(Path.GetTempPath(), "prodm-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(strHome)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", strHome)
@@ -32,7 +33,6 @@ Public Class AppHarness
     Public Shared Sub Start(Optional p_strProduct As String = "BPR")
         Stop_()
         Messages.Clear()
-        Answers.Clear()
         pDialogActions.Clear()
         gProductName = p_strProduct
         clsRegistry.APPNAME_SUB = p_strProduct
@@ -94,7 +94,7 @@ Public Class AppHarness
                 Dim blAnswer As Boolean = If(Answers.Count > 0, Answers.Dequeue(), True)
                 Dim objButtons = objForm.Controls.OfType(Of Button).ToList
                 Dim objResult As DialogResult = If(blAnswer, DialogResult.Yes, DialogResult.No)
-                If Not objButtons.Any(Function(b) b.DialogResult = objResult) Then objResult = If(blAnswer, DialogResult.OK, DialogResult.Cancel)
+                If Not objButtons.Any(Function(b) b.DialogResult = objResult OrElse b.Text = objResult.ToString) Then objResult = If(blAnswer, DialogResult.OK, DialogResult.Cancel)
                 objForm.DialogResult = objResult
                 Return
             End If
