@@ -116,17 +116,26 @@ Public Class DistFileTests
         Assert.Equal({"山田", "第1版", strSave & ".igb"}, {frmAgain.txtCreator.Text, frmAgain.txtComment.Text, frmAgain.txtSavePath.Text})
         frmAgain.Close()
 
-        ' import: the package's configuration comes back; the bundled template is not saved (No)
+        ' import from the main menu: the package's configuration comes back; the bundled template is not saved (No)
         AppHarness.Query("UPDATE GroupShape SET Name = 'changed' WHERE Id = 2")
-        Dim frmImport As New frmDistFileImport
-        frmImport.Show()
-        frmImport.txtDistributionFilePath.Text = strSave & ".igb"
         AppHarness.Answers.Enqueue(True)
         AppHarness.Answers.Enqueue(False)
-        frmImport.cmdOK.PerformClick()
+        Dim blClosed As Boolean
+        AppHarness.OnDialog(Of frmDistFileImport)(Sub(f)
+                                                      f.txtDistributionFilePath.Text = strSave & ".igb"
+                                                      ' clicked outside the harness's timer, which answers the message boxes
+                                                      AddHandler f.FormClosing, Sub() blClosed = True
+                                                      f.BeginInvoke(Sub()
+                                                                        f.cmdOK.PerformClick()
+                                                                        If Not blClosed Then f.Close()
+                                                                    End Sub)
+                                                  End Sub)
+        Dim frmMenu As New frmMainMenu
+        frmMenu.Show()
+        frmMenu.cmdDistFileImport.PerformClick()
+        Assert.True(blClosed)
         Assert.Equal("配布ファイルの取り込みに成功しました。", AppHarness.Messages(AppHarness.Messages.Count - 2))
         Assert.StartsWith("取り込まれた配布ファイルには以下のファイルが同梱されています。", AppHarness.Messages.Last)
-        Assert.False(frmImport.Visible)
         Assert.Equal("packaged", scalar("SELECT Name FROM GroupShape WHERE Id = 2"))
         Assert.Equal(strSave & ".igb", clsRegistry.getValue("frmDistFileImport", "txtDistributionFilePath"))
     End Sub
