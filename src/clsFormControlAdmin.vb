@@ -522,7 +522,7 @@ Public Class clsFormControlAdmin
                     ' SelectedValue is set after binding so that it can match a bound row. An
                     ' empty ID leaves the selection that binding chose.
                     If p_strSelectID <> "" Then
-                        .SelectedValue = p_strSelectID
+                        .SelectedValue = CInt(p_strSelectID)
                     End If
                 End With
 
