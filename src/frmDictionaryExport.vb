@@ -116,6 +116,7 @@ Public Class frmDictionaryExport
         End If
         ' Only the name part is validated; the extension comes from the template.
         If clsCommon.IsFileNameCheck(System.IO.Path.GetFileNameWithoutExtension(strExportFile)) = False Then
+            clsCommon.MsgBoxCmn(clsCommon.emMesKind.Warn, "ファイル名が不正です。", Nothing)
             Exit Function
         End If
 

@@ -165,6 +165,7 @@ Public Class frmDictionaryImport
         End If
 
         If clsCommon.IsFileNameCheck(IO.Path.GetFileNameWithoutExtension(wrkStr)) = False Then
+            clsCommon.MsgBoxCmn(clsCommon.emMesKind.Warn, "ファイル名が不正です。", Nothing)
             Return False
         End If
 

@@ -64,4 +64,107 @@ Public Class DictionaryTests
         Assert.Equal(lstBefore.Select(Function(s) s.Replace("佐藤", "田中")).ToList, lstAfter)
     End Sub
 
+    <Fact>
+    Public Sub ExportRefusesMissingInputAndOverwritesOnlyAfterConfirmation()
+        AppHarness.StartFresh("BPR")
+        Dim frm As New frmDictionaryExport
+        frm.Show()
+        frm.cmdOk.PerformClick()
+        frm.txtOutputDicFile.Text = Path.Combine(Path.GetTempPath(), "a*b.xlsx")
+        frm.cmdOk.PerformClick()
+        frm.txtOutputDicFile.Text = pFile
+        frm.ClstSelectOutputShape.checkAll(False)
+        frm.cmdOk.PerformClick()
+        Assert.Equal({"出力ファイルが未入力です", "ファイル名が不正です。", "出力する図形が選択されていません。"}, AppHarness.Messages)
+        Assert.False(File.Exists(pFile))
+
+        ' an existing file is kept when the overwrite is declined
+        File.WriteAllText(pFile, "old")
+        frm.ClstSelectOutputShape.checkAll(True)
+        AppHarness.Answers.Enqueue(False)
+        frm.cmdOk.PerformClick()
+        Assert.Equal("同名のファイルを上書きします。" & vbCrLf & "よろしいでしょうか？", AppHarness.Messages.Last)
+        Assert.Equal("old", File.ReadAllText(pFile))
+    End Sub
+
+    <Fact>
+    Public Sub ImportRefusesAMissingFileOrAWorkbookWithoutConfiguration()
+        AppHarness.StartFresh("BPR")
+        Dim frm As frmDictionaryImport = importForm(pFile)
+        Using wb As New XLWorkbook()
+            wb.AddWorksheet("作業")
+            wb.SaveAs(pFile)
+        End Using
+        frm = importForm(pFile)
+        Assert.Equal({"指定されたファイルは存在しません。", "取込処理に必要なシートが存在しません。"}, AppHarness.Messages)
+        Assert.Equal("", frm.txtImportDicFile.Text)
+        Assert.Equal(0, frm.ClstSelectImportShape.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ImportRefusesAWorkbookWithBadValuesAndChangesNothing()
+        AppHarness.StartFresh("BPR")
+        Dim lstBefore As List(Of String) = rowsOf(AppHarness.Query(SQL_DICTIONARY))
+        For Each actEdit As Action(Of IXLWorksheet) In New Action(Of IXLWorksheet)() {
+                Sub(ws) ws.Cell(3, 3).Value = "0001",
+                Sub(ws) ws.Cell(2, 9).Value = New String("長"c, 21),
+                Sub(ws) ws.Workbook.Worksheet("DicConfigItem").Cell(13, 7).Value = "騒音"}
+            export()
+            editSheet(actEdit)
+            Dim frm As frmDictionaryImport = importForm(pFile)
+            frm.cmdOk.PerformClick()
+            Assert.StartsWith("取込ファイルの入力データにエラーが存在します。", AppHarness.Messages.Last)
+            Assert.Equal(lstBefore, rowsOf(AppHarness.Query(SQL_DICTIONARY)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DictionaryScreenFiltersEditsAndSavesAShape()
+        AppHarness.StartFresh("BPR")
+        Dim frm As New frmDictionary
+        frm.Show()
+        Dim dgv As ProDMCommonAddin.cmpDataGridView4List = frm.dgvDictionary
+        Assert.Equal("作業", frm.uctDictionaryShape.ddlValue.Text)
+        Assert.Equal("担当", dgv.Columns("bp_UserDefine200101000001").HeaderText)
+        Assert.Equal({"(全て)", "(空白)", "G01"}, frm.uctDictionaryGroupID.ddlValue.Items.Cast(Of DataRowView).Select(Function(r) r("Value").ToString).ToArray)
+        Assert.Equal(2, dgv.Rows.Count)
+
+        ' a row added under the blank filter, an edited row and a deleted row
+        frm.uctDictionaryGroupID.ddlValue.SelectedIndex = 1
+        Assert.Equal(0, dgv.Rows.Count)
+        frm.cmdDictionaryRowAdd.PerformClick()
+        dgv.Rows(0).Cells("bp_DictionaryNumber").Value = "0003"
+        frm.uctDictionaryGroupID.ddlValue.SelectedIndex = 0
+        dgv.Rows(0).Cells("bp_UserDefine200101000001").Value = "鈴木"
+        dgv.CurrentCell = dgv.Rows(1).Cells("bp_DictionaryNumber")
+        frm.cmdDictionaryRowDelete.PerformClick()
+        frm.cmdOk.PerformClick()
+        Assert.Equal("更新しました", AppHarness.Messages.Last)
+        Assert.Equal({"1001|0|bp_DecTree200101000008|1-1-2", "1001|0|bp_DictionaryGroupID|G01", "1001|0|bp_DictionaryNumber|0001",
+                      "1001|0|bp_UserDefine200101000001|鈴木", "1001|0|bp_UserDefine200101000002|毎日", "1001|0|bp_UserDefine200101000004|温度,異物",
+                      "1001|1|bp_DictionaryNumber|0003"}, rowsOf(AppHarness.Query(SQL_DICTIONARY)))
+    End Sub
+
+    <Fact>
+    Public Sub DictionaryScreenRefusesBadRows()
+        AppHarness.StartFresh("BPR")
+        Dim lstBefore As List(Of String) = rowsOf(AppHarness.Query(SQL_DICTIONARY))
+        Dim frm As New frmDictionary
+        frm.Show()
+        Dim dgv As ProDMCommonAddin.cmpDataGridView4List = frm.dgvDictionary
+        For Each strCase As String() In {
+                ({"bp_DictionaryNumber", "0001", "同一の辞書グループIDと辞書番号の組み合わせは登録できません"}),
+                ({"bp_DictionaryNumber", "", "辞書番号が未入力です"}),
+                ({"bp_DictionaryGroupID", New String("G"c, 21), "辞書グループIDの桁数が不正です"}),
+                ({"bp_UserDefine200101000009", "1.5", "数量の入力条件(数字、半角文字など)に合致していません"})}
+            Dim strOld As String = dgv.Rows(1).Cells(strCase(0)).Value.ToString
+            dgv.Rows(1).Cells(strCase(0)).Value = strCase(1)
+            frm.cmdOk.PerformClick()
+            Assert.Equal(strCase(2), AppHarness.Messages.Last)
+            Assert.Equal(strCase(0), dgv.CurrentCell.OwningColumn.Name)
+            dgv.Rows(1).Cells(strCase(0)).Value = strOld
+        Next
+        Assert.Equal(lstBefore, rowsOf(AppHarness.Query(SQL_DICTIONARY)))
+    End Sub
+
 End Class
