@@ -110,7 +110,7 @@ Public Class frmDictionary
         _dtItem = clsSQLExec.Query.getShapeItem4DictionaryData(htParam)
         ProDMCommonAddin.clsFormControl.removeItemByItemAttribute(_dtItem, CType(clsSQLExec.Query.getItem(htParam), DataTable))
         Dim strGroupFilter As String = "CustomDataName = '" & clsTableDictionaryData.F_DICTIONARY_COLUMN_GROUPID_NAME & "'"
-        For Each drItem As DataRow In _dtItem.Select(strGroupFilter).Concat(_dtItem.Select("NOT (" & strGroupFilter & ")"))
+        For Each drItem As DataRow In _dtItem.Select(strGroupFilter).Concat(_dtItem.Rows.Cast(Of DataRow))
             Dim strName As String = drItem("CustomDataName").ToString
             If lstName.Contains(strName) Then Continue For
             lstName.Add(strName)
