@@ -12,6 +12,7 @@ Public Class DistFileTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         AppHarness.Stop_()
+        Directory.Delete(pTemp, True)
     End Sub
 
     ''' <summary>Fills the create screen and clicks OK.</summary>
