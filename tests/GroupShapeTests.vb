@@ -4,7 +4,6 @@ Imports System.Reflection
 Public Class GroupShapeTests
     Implements IDisposable
 
-
     Public Sub Dispose() Implements IDisposable.Dispose
         AppHarness.Stop_()
     End Sub
