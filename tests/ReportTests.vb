@@ -30,7 +30,8 @@ Public Class ReportTests
         If pError IsNot Nothing Then Throw New Exception("dialog action failed", pError)
     End Sub
 
-    ''' <summary>Answers the next file dialog with p_strPath (Mono's dialog form, through its Open button handler).</summary>
+    ''' <summary>Answers the next file dialog with p_strPath (Mono's dialog form, through its Open button handler,
+    ''' once its view shows the file's folder: a view folder that does not exist would be refused first).</summary>
     Private Shared Sub PickFile(p_strPath As String)
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
@@ -39,6 +40,9 @@ Public Class ReportTests
                                          tmr.Stop()
                                          Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
                                          Dim dlg As Object = f.GetType.GetField("owner", flags).GetValue(f)
+                                         Dim objView As Object = GetType(FileDialog).GetField("mwfFileView", flags).GetValue(dlg)
+                                         objView.GetType.GetMethod("ChangeDirectory", flags Or BindingFlags.Public, Nothing, {GetType(Object), GetType(String), GetType(String)}, Nothing) _
+                                             .Invoke(objView, {Nothing, Path.GetDirectoryName(p_strPath), GetType(FileDialog).GetProperty("CustomFilter", flags).GetValue(dlg)})
                                          CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = p_strPath
                                          GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(dlg, {Nothing, EventArgs.Empty})
                                          Return
