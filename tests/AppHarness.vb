@@ -72,7 +72,8 @@ Public Class AppHarness
         End If
     End Sub
 
-    ''' <summary>Runs p_action on the next shown form of type T (e.g. a dialog opened with ShowDialog).</summary>
+    ''' <summary>Runs p_action on the next shown form of type T (e.g. a dialog opened with ShowDialog),
+    ''' posted to the dialog's own loop so that message boxes and dialogs it raises are answered too.</summary>
     Public Shared Sub OnDialog(Of T As Form)(p_action As Action(Of T))
         pDialogActions.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) p_action(CType(f, T))))
     End Sub
@@ -102,7 +103,7 @@ Public Class AppHarness
             If intIndex >= 0 AndAlso objForm.Modal Then
                 Dim objAction As Action(Of Form) = pDialogActions(intIndex).Value
                 pDialogActions.RemoveAt(intIndex)
-                objAction(objForm)
+                objForm.BeginInvoke(New MethodInvoker(Sub() objAction(objForm)))
                 Return
             End If
         Next
@@ -116,6 +117,27 @@ Public Class AppHarness
             Threading.Thread.Sleep(10)
         End While
     End Sub
+
+    ''' <summary>The first cell of a query, as text.</summary>
+    Public Shared Function Value(p_strSql As String) As String
+        Return Query(p_strSql).Rows(0)(0).ToString
+    End Function
+
+    ''' <summary>Every row of a query as "a,b", the rows joined by ";".</summary>
+    Public Shared Function Rows(p_strSql As String) As String
+        Return String.Join(";", Query(p_strSql).Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)))
+    End Function
+
+    ''' <summary>Right-clicks a node as the user does: the cursor over it, then MouseDown; returns the tree's menu.</summary>
+    Public Shared Function RightClick(p_tree As TreeView, p_node As TreeNode) As ContextMenuStrip
+        p_node.EnsureVisible()
+        Dim pt As New Point(p_node.Bounds.X + 3, p_node.Bounds.Y + p_node.Bounds.Height \ 2)
+        Cursor.Position = p_tree.PointToScreen(pt)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(p_tree, {New MouseEventArgs(MouseButtons.Right, 1, pt.X, pt.Y, 0)})
+        Assert.Same(p_node, p_tree.SelectedNode)
+        Return p_tree.ContextMenuStrip
+    End Function
 
     ''' <summary>Runs a query on the connected database.</summary>
     Public Shared Function Query(p_strSql As String) As DataTable

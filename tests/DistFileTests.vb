@@ -39,10 +39,6 @@ Public Class DistFileTests
         Return frm
     End Function
 
-    Private Shared Function scalar(p_strSql As String) As String
-        Return AppHarness.Query(p_strSql).Rows(0)(0).ToString
-    End Function
-
     Private Shared Function configVersion() As String
         Return New clsDistributionInfo(Path.Combine(gSe.AdminKitConfigFolder, "distributionInfo.xml"))._version
     End Function
@@ -81,14 +77,14 @@ Public Class DistFileTests
     Private Shared Sub assertCurrentVersion()
         Assert.Equal(gSe.ProDMVersion, configVersion())
         Assert.False(Directory.Exists(gSe.AdminKitRestoreFolder))
-        Assert.Equal("0", scalar("SELECT COUNT(*) FROM GroupItemCrossMatrix"))
-        Assert.Equal("0", scalar("SELECT COUNT(*) FROM ItemCrossMatrix"))
-        Assert.Equal("Custom.Risk/Custom.Risk/0", scalar("SELECT DefaultPalette || '/' || SystemDefaultPalette || '/' || DeleteFlag FROM DiagramType WHERE Id = 2"))
+        Assert.Equal("0", AppHarness.Value("SELECT COUNT(*) FROM GroupItemCrossMatrix"))
+        Assert.Equal("0", AppHarness.Value("SELECT COUNT(*) FROM ItemCrossMatrix"))
+        Assert.Equal("Custom.Risk/Custom.Risk/0", AppHarness.Value("SELECT DefaultPalette || '/' || SystemDefaultPalette || '/' || DeleteFlag FROM DiagramType WHERE Id = 2"))
         ' system data: the dictionary group ID under its new name, the formulas in the shapes' items
-        Assert.Equal("0", scalar("SELECT COUNT(*) FROM (SELECT CustomDataName FROM GroupItem UNION ALL SELECT CustomDataName FROM Item UNION ALL SELECT CustomDataName FROM DictionaryData) WHERE CustomDataName = 'DictionaryGroupId'"))
-        Assert.Equal("bp_DictionaryGroupID/bp_DictionaryGroupID/20", scalar("SELECT Name || '/' || CustomDataName || '/' || Length FROM Item WHERE ShapeId = 1002 AND Id = 9"))
-        Assert.Equal("2", scalar("SELECT COUNT(*) FROM DictionaryData WHERE CustomDataName = 'bp_DictionaryGroupID'"))
-        Assert.Equal("[数量]*2", scalar("SELECT Format FROM Item WHERE ShapeId = 1001 AND Id = 23"))
+        Assert.Equal("0", AppHarness.Value("SELECT COUNT(*) FROM (SELECT CustomDataName FROM GroupItem UNION ALL SELECT CustomDataName FROM Item UNION ALL SELECT CustomDataName FROM DictionaryData) WHERE CustomDataName = 'DictionaryGroupId'"))
+        Assert.Equal("bp_DictionaryGroupID/bp_DictionaryGroupID/20", AppHarness.Value("SELECT Name || '/' || CustomDataName || '/' || Length FROM Item WHERE ShapeId = 1002 AND Id = 9"))
+        Assert.Equal("2", AppHarness.Value("SELECT COUNT(*) FROM DictionaryData WHERE CustomDataName = 'bp_DictionaryGroupID'"))
+        Assert.Equal("[数量]*2", AppHarness.Value("SELECT Format FROM Item WHERE ShapeId = 1001 AND Id = 23"))
     End Sub
 
     <Fact>
@@ -124,12 +120,9 @@ Public Class DistFileTests
         Dim blClosed As Boolean
         AppHarness.OnDialog(Of frmDistFileImport)(Sub(f)
                                                       f.txtDistributionFilePath.Text = strSave & ".igb"
-                                                      ' clicked outside the harness's timer, which answers the message boxes
                                                       AddHandler f.FormClosing, Sub() blClosed = True
-                                                      f.BeginInvoke(Sub()
-                                                                        f.cmdOK.PerformClick()
-                                                                        If Not blClosed Then f.Close()
-                                                                    End Sub)
+                                                      f.cmdOK.PerformClick()
+                                                      If Not blClosed Then f.Close()
                                                   End Sub)
         Dim frmMenu As New frmMainMenu
         frmMenu.Show()
@@ -137,7 +130,7 @@ Public Class DistFileTests
         Assert.True(blClosed)
         Assert.Equal("配布ファイルの取り込みに成功しました。", AppHarness.Messages(AppHarness.Messages.Count - 2))
         Assert.StartsWith("取り込まれた配布ファイルには以下のファイルが同梱されています。", AppHarness.Messages.Last)
-        Assert.Equal("packaged", scalar("SELECT Name FROM GroupShape WHERE Id = 2"))
+        Assert.Equal("packaged", AppHarness.Value("SELECT Name FROM GroupShape WHERE Id = 2"))
         Assert.Equal(strSave & ".igb", clsRegistry.getValue("frmDistFileImport", "txtDistributionFilePath"))
     End Sub
 
@@ -182,14 +175,14 @@ Public Class DistFileTests
             frm = import(kv.Key)
             Assert.Equal(kv.Value, AppHarness.Messages.Last)
             Assert.True(frm.Visible)
-            Assert.Equal("mine", scalar("SELECT Name FROM GroupShape WHERE Id = 2"))
+            Assert.Equal("mine", AppHarness.Value("SELECT Name FROM GroupShape WHERE Id = 2"))
             frm.Close()
         Next
 
         ' the default package replaces the configuration
         import("default")
         Assert.Equal("配布ファイルの取り込みに成功しました。", AppHarness.Messages.Last)
-        Assert.Equal("業務", scalar("SELECT Name FROM GroupShape WHERE Id = 2"))
+        Assert.Equal("業務", AppHarness.Value("SELECT Name FROM GroupShape WHERE Id = 2"))
     End Sub
 
     <Fact>
@@ -221,14 +214,14 @@ Public Class DistFileTests
 
         AppHarness.Start("BPR")
         Assert.StartsWith("データを前回異常終了時前の状態に戻します。", AppHarness.Messages.Single)
-        Assert.Equal("backup", scalar("SELECT Name FROM GroupShape WHERE Id = 2"))
+        Assert.Equal("backup", AppHarness.Value("SELECT Name FROM GroupShape WHERE Id = 2"))
         Assert.False(Directory.Exists(gSe.AdminKitRestoreFolder))
 
         My.Computer.FileSystem.CopyDirectory(gSe.AdminKitConfigFolder, gSe.AdminKitRestoreFolder)
         AppHarness.Stop_()
         AppHarness.Answers.Enqueue(False)
         AppHarness.Start("BPR")
-        Assert.Equal("業務", scalar("SELECT Name FROM GroupShape WHERE Id = 2"))
+        Assert.Equal("業務", AppHarness.Value("SELECT Name FROM GroupShape WHERE Id = 2"))
         Assert.False(Directory.Exists(gSe.AdminKitRestoreFolder))
     End Sub
 End Class

@@ -14,10 +14,6 @@ Public Class ItemDialogTests
         Return frm
     End Function
 
-    Private Function rows(p_strSql As String) As String
-        Return String.Join(";", AppHarness.Query(p_strSql).Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)))
-    End Function
-
     Private Function nodeNames(p_frm As frmDecisionTreeOrder) As String
         Return String.Join(" ", p_frm.trvOrder.GetAllNodes().Cast(Of TreeNode).Select(Function(n) n.Name))
     End Function
@@ -43,9 +39,9 @@ Public Class ItemDialogTests
         frm.cmdOk.PerformClick()
 
         Dim strExpected As String = "1,1,,;1-1,2,重点管理,一般管理;1-2,3,委託先管理,対象外"
-        Assert.Equal(strExpected, rows("SELECT QuestionOrderId, QuestionId, YesValue, NoValue FROM GroupQuestionOrder WHERE ShapeId = 2 AND ItemId = 25 ORDER BY QuestionOrderId"))
+        Assert.Equal(strExpected, AppHarness.Rows("SELECT QuestionOrderId, QuestionId, YesValue, NoValue FROM GroupQuestionOrder WHERE ShapeId = 2 AND ItemId = 25 ORDER BY QuestionOrderId"))
         For Each intShape As Integer In {1001, 1002}
-            Assert.Equal(strExpected, rows("SELECT QuestionOrderId, QuestionId, YesValue, NoValue FROM QuestionOrder WHERE ShapeId = " & intShape & " AND ItemId = 25 ORDER BY QuestionOrderId"))
+            Assert.Equal(strExpected, AppHarness.Rows("SELECT QuestionOrderId, QuestionId, YesValue, NoValue FROM QuestionOrder WHERE ShapeId = " & intShape & " AND ItemId = 25 ORDER BY QuestionOrderId"))
         Next
 
         Dim strReopened As String = Nothing
@@ -94,7 +90,7 @@ Public Class ItemDialogTests
         frm.cmdOk.PerformClick()
         Assert.EndsWith("が未入力です", AppHarness.Messages.Last)
         Assert.True(frm.Visible)
-        Assert.Equal("2", rows("SELECT COUNT(*) FROM GroupQuestionOrder WHERE ShapeId = 2 AND ItemId = 25"))
+        Assert.Equal("2", AppHarness.Rows("SELECT COUNT(*) FROM GroupQuestionOrder WHERE ShapeId = 2 AND ItemId = 25"))
     End Sub
 
     Private Function rowsOf(p_frm As frmDecisionTreeOrder) As String
@@ -108,7 +104,7 @@ Public Class ItemDialogTests
         Dim strItems As String = Nothing
         Dim strMessages As String = Nothing
         AppHarness.OnDialog(Of frmAutoComputeFormula)(
-            Sub(d) d.BeginInvoke(New MethodInvoker(Sub()
+            Sub(d)
                 strItems = String.Join(",", d.lstItem.Items.Cast(Of String)) & "|" & d.txtFormula.Text
                 For Each strBad As String In {"[数量]*", "[不明]*2", "[数量"}
                     d.txtFormula.Text = strBad
@@ -121,14 +117,14 @@ Public Class ItemDialogTests
                 d.cmdInsertFormulaItem.PerformClick()
                 d.txtFormula.AppendText("+1)*3")
                 d.cmdOk.PerformClick()
-            End Sub)))
+            End Sub)
         frm.cmdAutoCompute.PerformClick()
         Assert.Equal("数量|[数量]*2", strItems)
         Assert.Equal(3, strMessages.Split("|"c).Count(Function(m) m.Contains("計算できません")))
         Assert.Equal("([数量]+1)*3", frm.EditAutoFormula)
 
         frm.cmdOk.PerformClick()
-        Assert.Equal("([数量]+1)*3;([数量]+1)*3;([数量]+1)*3", rows("SELECT Format FROM GroupItem WHERE Id = 23 UNION ALL SELECT Format FROM Item WHERE Id = 23"))
+        Assert.Equal("([数量]+1)*3;([数量]+1)*3;([数量]+1)*3", AppHarness.Rows("SELECT Format FROM GroupItem WHERE Id = 23 UNION ALL SELECT Format FROM Item WHERE Id = 23"))
     End Sub
 
     <Fact>
@@ -138,7 +134,7 @@ Public Class ItemDialogTests
         Dim strShown As String = Nothing
         Dim intMessages As Integer
         AppHarness.OnDialog(Of frmCrossMatrixInput)(
-            Sub(d) d.BeginInvoke(New MethodInvoker(Sub()
+            Sub(d)
                 strShown = d.uctXItem.ddlValue.Text & "," & d.uctYItem.ddlValue.Text & "|" & gridText(d)
                 ' the same item on both axes is refused
                 d.uctYItem.ddlValue.SelectedValue = 17L
@@ -151,15 +147,15 @@ Public Class ItemDialogTests
                     Next
                 Next
                 d.cmdOk.PerformClick()
-            End Sub)))
+            End Sub)
         frm.cmdCrossMatrix.PerformClick()
         Assert.Equal("頻度,影響度|影響度 \ 頻度,毎日,毎週,毎月;大,A,B,C;小,B,C,C", strShown)
         Assert.Equal(1, intMessages)
 
         frm.cmdOk.PerformClick()
         Dim strExpected As String = "17,27,毎日,標準,R01;17,27,毎週,標準,R02;17,27,毎月,標準,R03;17,27,毎日,特殊,R11;17,27,毎週,特殊,R12;17,27,毎月,特殊,R13"
-        Assert.Equal(strExpected, rows("SELECT X_ItemId, Y_ItemId, X_Value, Y_Value, Value FROM GroupItemCrossMatrix WHERE ShapeId = 2 AND ItemId = 22 ORDER BY rowid"))
-        Assert.Equal(strExpected, rows("SELECT X_ItemId, Y_ItemId, X_Value, Y_Value, Value FROM ItemCrossMatrix WHERE ShapeId = 1002 AND ItemId = 22 ORDER BY rowid"))
+        Assert.Equal(strExpected, AppHarness.Rows("SELECT X_ItemId, Y_ItemId, X_Value, Y_Value, Value FROM GroupItemCrossMatrix WHERE ShapeId = 2 AND ItemId = 22 ORDER BY rowid"))
+        Assert.Equal(strExpected, AppHarness.Rows("SELECT X_ItemId, Y_ItemId, X_Value, Y_Value, Value FROM ItemCrossMatrix WHERE ShapeId = 1002 AND ItemId = 22 ORDER BY rowid"))
     End Sub
 
     Private Function gridText(p_frm As frmCrossMatrixInput) As String
@@ -178,6 +174,6 @@ Public Class ItemDialogTests
         dtList.Rows.Add(2, 17, DBNull.Value, "毎年")
         frm.cmdOk.PerformClick()
         Assert.Contains(AppHarness.Messages, Function(m) m.StartsWith("この項目は[リスク評価]の軸項目として使用しているため"))
-        Assert.Equal("4", rows("SELECT COUNT(*) FROM ItemList WHERE ShapeId = 1001 AND ItemId = 17"))
+        Assert.Equal("4", AppHarness.Rows("SELECT COUNT(*) FROM ItemList WHERE ShapeId = 1001 AND ItemId = 17"))
     End Sub
 End Class

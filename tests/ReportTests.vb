@@ -11,11 +11,11 @@ Public Class ReportTests
         AppHarness.Stop_()
     End Sub
 
-    ''' <summary>Runs p_action on the next modal T once its own events are done, outside the harness timer (so it may open dialogs and message boxes), then closes it if still open.</summary>
+    ''' <summary>Runs p_action on the next modal T, keeps what it throws for ThrowDriveError, then closes it if still open.</summary>
     Friend Shared Sub Drive(Of T As Form)(p_action As Action(Of T))
         pError = Nothing
-        AppHarness.OnDialog(Of T)(Sub(f) f.BeginInvoke(New Action(
-            Sub()
+        AppHarness.OnDialog(Of T)(
+            Sub(f)
                 Try
                     p_action(f)
                 Catch ex As Exception
@@ -23,7 +23,7 @@ Public Class ReportTests
                 Finally
                     If f.Visible Then f.Close()
                 End Try
-            End Sub)))
+            End Sub)
     End Sub
 
     Friend Shared Sub ThrowDriveError()

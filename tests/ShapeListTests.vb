@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>Issue "Items by shape (HACCP)": frmShapeList, frmShapeItem, frmShapeTabAndExtClass.</summary>
 Public Class ShapeListTests
     Implements IDisposable
@@ -21,19 +19,6 @@ Public Class ShapeListTests
             Function(n) CType(n.Tag, DataRow).Table.Columns.Contains("Type") AndAlso CInt(CType(n.Tag, DataRow)("ShapeId")) = p_intShapeId AndAlso CInt(CType(n.Tag, DataRow)("Id")) = p_intId)
     End Function
 
-    ''' <summary>Presses the right button over the node as the user does.</summary>
-    Private Function menuOf(p_frm As frmShapeList, p_objNode As TreeNode) As ContextMenuStrip
-        p_objNode.EnsureVisible()
-        Cursor.Position = p_frm.trvShapeItem.PointToScreen(New Point(p_objNode.Bounds.X + 3, p_objNode.Bounds.Y + 3))
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p_frm.trvShapeItem, {New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
-        Assert.True(p_objNode Is p_frm.trvShapeItem.SelectedNode, Cursor.Position.ToString & p_frm.trvShapeItem.PointToScreen(New Point(p_objNode.Bounds.X + 3, p_objNode.Bounds.Y + 3)).ToString & p_objNode.Bounds.ToString)
-        Return p_frm.trvShapeItem.ContextMenuStrip
-    End Function
-
-    Private Function value(p_strSql As String) As String
-        Return String.Join(";", AppHarness.Query(p_strSql).Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)))
-    End Function
-
     <Fact>
     Public Sub MainMenuOpensShapesOfEachGroupWithTheirItemsInOrder()
         AppHarness.StartFresh("HACCP")
@@ -50,7 +35,7 @@ Public Class ShapeListTests
                 lstSeen.Add(String.Join(",", objShape.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
                 lstSeen.Add(String.Join(",", objShape.Nodes(1).Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
                 ' the menu fits the node: none on a shape, tab/class editor on tabs and classes, item editor on items
-                lstSeen.Add(String.Join(",", {menuOf(f, objShape), menuOf(f, objShape.Nodes(1)), menuOf(f, objShape.Nodes(1).Nodes(0)), menuOf(f, objShape.Nodes(0).Nodes(0))}.Select(Function(m) If(m Is Nothing, "-", m.Name & ":" & m.Items(0).Text))))
+                lstSeen.Add(String.Join(",", {AppHarness.RightClick(f.trvShapeItem, objShape), AppHarness.RightClick(f.trvShapeItem, objShape.Nodes(1)), AppHarness.RightClick(f.trvShapeItem, objShape.Nodes(1).Nodes(0)), AppHarness.RightClick(f.trvShapeItem, objShape.Nodes(0).Nodes(0))}.Select(Function(m) If(m Is Nothing, "-", m.Name & ":" & m.Items(0).Text))))
                 f.cmdClose.PerformClick()
             End Sub)
         frmMenu.cmdShapeList.PerformClick()
@@ -66,17 +51,17 @@ Public Class ShapeListTests
         Dim objNode As TreeNode = findNode(frm, 1001, 16)
         frm.trvShapeItem.SelectedNode = objNode
         AppHarness.OnDialog(Of frmShapeItem)(
-            Sub(d) d.BeginInvoke(New MethodInvoker(Sub()
+            Sub(d)
                 d.uctItemName.txtValue.Text = "担当者名"
                 d.chkUnUse.Checked = True
                 d.uctInputLength.txtValue.Text = "30"
                 d.cmdOk.PerformClick()
-            End Sub)))
+            End Sub)
         frm.tsmEdit.PerformClick()
         Assert.Equal("担当者名", objNode.Text)
-        Assert.Equal("担当者名,Hide,30", value("SELECT DispName, Attribute, Length FROM Item WHERE ShapeId = 1001 AND Id = 16"))
-        Assert.Equal("担当,Enable,20", value("SELECT DispName, Attribute, Length FROM Item WHERE ShapeId = 1002 AND Id = 16"))
-        Assert.Equal("担当,Enable,20", value("SELECT DispName, Attribute, Length FROM GroupItem WHERE ShapeId = 2 AND Id = 16"))
+        Assert.Equal("担当者名,Hide,30", AppHarness.Rows("SELECT DispName, Attribute, Length FROM Item WHERE ShapeId = 1001 AND Id = 16"))
+        Assert.Equal("担当,Enable,20", AppHarness.Rows("SELECT DispName, Attribute, Length FROM Item WHERE ShapeId = 1002 AND Id = 16"))
+        Assert.Equal("担当,Enable,20", AppHarness.Rows("SELECT DispName, Attribute, Length FROM GroupItem WHERE ShapeId = 2 AND Id = 16"))
     End Sub
 
     <Fact>
@@ -87,17 +72,17 @@ Public Class ShapeListTests
         frm.trvShapeItem.SelectedNode = objNode
         Dim strShown As String = Nothing
         AppHarness.OnDialog(Of frmShapeTabAndExtClass)(
-            Sub(d) d.BeginInvoke(New MethodInvoker(Sub()
+            Sub(d)
                 strShown = String.Join(",", d.Text, d.uctShapeGroupName.txtValue.Text, d.uctShapeName.txtValue.Text, d.uctItemName.txtValue.Text, d.chkUnUse.Checked)
                 d.uctItemName.txtValue.Text = "分類A"
                 d.chkUnUse.Checked = True
                 d.cmdOk.PerformClick()
-            End Sub)))
+            End Sub)
         frm.tsmEditTabAndExtClass.PerformClick()
         Assert.Equal("項目定義(図形 タブ・分類),業務,Decision,分類1,False", strShown)
         Assert.Equal("分類A", objNode.Text)
-        Assert.Equal("分類A,Hide;分類1,Enable", value("SELECT DispName, Attribute FROM Item WHERE Id = 15 ORDER BY ShapeId DESC"))
-        Assert.Equal("分類1", value("SELECT DispName FROM GroupItem WHERE ShapeId = 2 AND Id = 15"))
+        Assert.Equal("分類A,Hide;分類1,Enable", AppHarness.Rows("SELECT DispName, Attribute FROM Item WHERE Id = 15 ORDER BY ShapeId DESC"))
+        Assert.Equal("分類1", AppHarness.Rows("SELECT DispName FROM GroupItem WHERE ShapeId = 2 AND Id = 15"))
     End Sub
 
     <Fact>
@@ -113,15 +98,15 @@ Public Class ShapeListTests
                 m.cmdOk.PerformClick()
             End Sub)
         AppHarness.OnDialog(Of frmShapeItem)(
-            Sub(d) d.BeginInvoke(New MethodInvoker(Sub()
+            Sub(d)
                 d.cmdCrossMatrix.PerformClick()
                 d.cmdOk.PerformClick()
-            End Sub)))
+            End Sub)
         frm.tsmEdit.PerformClick()
         Assert.Equal("頻度,影響度,False,False,C", strShown)
-        Assert.Equal("A,B,C,B,X,C", value("SELECT group_concat(Value) FROM (SELECT Value FROM ItemCrossMatrix WHERE ShapeId = 1002 AND ItemId = 22 ORDER BY rowid)"))
-        Assert.Equal("A,B,B,C,C,C", value("SELECT group_concat(Value) FROM (SELECT Value FROM ItemCrossMatrix WHERE ShapeId = 1001 AND ItemId = 22 ORDER BY rowid)"))
-        Assert.Equal("2,22,17,18,毎週,小,X", value("SELECT * FROM ItemCrossMatrix WHERE ShapeId = 1002 AND Value = 'X'").Replace("1002,", "2,"))
+        Assert.Equal("A,B,C,B,X,C", AppHarness.Rows("SELECT group_concat(Value) FROM (SELECT Value FROM ItemCrossMatrix WHERE ShapeId = 1002 AND ItemId = 22 ORDER BY rowid)"))
+        Assert.Equal("A,B,B,C,C,C", AppHarness.Rows("SELECT group_concat(Value) FROM (SELECT Value FROM ItemCrossMatrix WHERE ShapeId = 1001 AND ItemId = 22 ORDER BY rowid)"))
+        Assert.Equal("2,22,17,18,毎週,小,X", AppHarness.Rows("SELECT * FROM ItemCrossMatrix WHERE ShapeId = 1002 AND Value = 'X'").Replace("1002,", "2,"))
     End Sub
 
     <Fact>
@@ -131,25 +116,25 @@ Public Class ShapeListTests
         Dim lstSeen As New List(Of String)
         frm.trvShapeItem.SelectedNode = findNode(frm, 1001, 7)
         AppHarness.OnDialog(Of frmShapeItem)(
-            Sub(d) d.BeginInvoke(New MethodInvoker(Sub()
+            Sub(d)
                 lstSeen.Add("item:" & d.chkUnUse.Enabled & "," & d.uctInputLength.Enabled)
                 d.uctItemName.txtValue.Text = " "
                 d.cmdOk.PerformClick()
                 lstSeen.Add(d.Visible & ":" & AppHarness.Messages.Last)
                 d.cmdCancel.PerformClick()
-            End Sub)))
+            End Sub)
         frm.tsmEdit.PerformClick()
         frm.trvShapeItem.SelectedNode = findNode(frm, 1001, 6)
         AppHarness.OnDialog(Of frmShapeTabAndExtClass)(
-            Sub(d) d.BeginInvoke(New MethodInvoker(Sub()
+            Sub(d)
                 lstSeen.Add("tab:" & d.chkUnUse.Enabled)
                 d.uctItemName.txtValue.Text = ""
                 d.cmdOk.PerformClick()
                 lstSeen.Add(d.Visible & ":" & AppHarness.Messages.Last)
                 d.cmdCancel.PerformClick()
-            End Sub)))
+            End Sub)
         frm.tsmEditTabAndExtClass.PerformClick()
         Assert.Equal({"item:False,False", "True:項目名が未入力です", "tab:False", "True:項目名が未入力です"}, lstSeen)
-        Assert.Equal("図形番号;基本", value("SELECT DispName FROM Item WHERE ShapeId = 1001 AND Id IN (7, 6) ORDER BY Id DESC"))
+        Assert.Equal("図形番号;基本", AppHarness.Rows("SELECT DispName FROM Item WHERE ShapeId = 1001 AND Id IN (7, 6) ORDER BY Id DESC"))
     End Sub
 End Class
