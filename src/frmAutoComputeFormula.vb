@@ -68,8 +68,12 @@ Public Class frmAutoComputeFormula
         gLogger.WriteInfo4StartMethod()
 
         If Not lstItem.SelectedItem Is Nothing Then
-            txtFormula.SelectedText = clsCustomData.F_AUTOCOMPUTE_BRACKETS_START & lstItem.SelectedItem.ToString & clsCustomData.F_AUTOCOMPUTE_BRACKETS_END
+            Dim strItem As String = clsCustomData.F_AUTOCOMPUTE_BRACKETS_START & lstItem.SelectedItem.ToString & clsCustomData.F_AUTOCOMPUTE_BRACKETS_END
+            Dim intCaret As Integer = txtFormula.SelectionStart + strItem.Length
+            txtFormula.SelectedText = strItem
             txtFormula.Focus()
+            '挿入した項目の後ろにキャレットを置き、選択はしない
+            txtFormula.Select(intCaret, 0)
         End If
 
         gLogger.WriteInfo4EndMethod()

@@ -252,12 +252,20 @@ Public Class frmDictionary
     End Function
 
     ''' <summary>
-    ''' 項目の桁数と入力条件のチェック（リスト項目・判断ツリーは対象外）
+    ''' 項目の桁数と入力条件のチェック（判断ツリーは対象外）。リスト項目は、区切り文字で区切った
+    ''' 各値が項目のリストにあること
     ''' </summary>
     ''' <returns>エラーメッセージ。正しければ""</returns>
     Private Function checkItemValue(p_drItem As DataRow, p_strValue As String) As String
         Dim strType As String = p_drItem("Type").ToString
-        If clsTableItem.isListDataInputType(strType, True) OrElse clsTableItem.isDecisionTree(strType) Then
+        If clsTableItem.isListDataInputType(strType, True) Then
+            Dim lstValue As List(Of String) = clsSQLExec.Query.getItemListData(p_drItem("ShapeId").ToString, p_drItem("Id").ToString, False).Rows.Cast(Of DataRow).Select(Function(dr) dr("Value").ToString).ToList
+            If p_strValue <> "" AndAlso Not Split(p_strValue, gSe("MultiDataDelimiter").ToString).All(Function(s) lstValue.Contains(s)) Then
+                Return p_drItem("DispName").ToString & "のリストに存在しないデータです。"
+            End If
+            Return ""
+        End If
+        If clsTableItem.isDecisionTree(strType) Then
             Return ""
         End If
 

@@ -43,6 +43,7 @@ Public Class frmGroupTabAndExtClass
         Me.uctItemName.txtValue.Text = Me.ItemData("DispName").ToString()
         Me.uctItemAttribute.optEnable.Checked = (Me.ItemData("Attribute").ToString() <> "Hide")
         Me.uctItemAttribute.optHide.Checked = Not Me.uctItemAttribute.optEnable.Checked
+        Me.uctItemAttribute.Enabled = Not clsTableGroupItem.isSystemItem(Me.ItemData("SystemFlag").ToString())
         Me.ActiveControl = Me.uctItemName.txtValue
 
         gLogger.WriteInfo4EndMethod()

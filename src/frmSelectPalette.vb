@@ -69,7 +69,7 @@ Public Class frmSelectPalette
                 clsSQLExec.Update.updateDefalutPalette(SelectPaletteData)
                 gDa.Commit(False)
 
-                Dim sVal As String = cmbDiagramType.SelectedValue.ToString
+                Dim sVal As Object = cmbDiagramType.SelectedValue
                 ' Rebinding reloads the saved DefaultPalette but resets the selection, so the
                 ' chosen Id is restored by value.
                 setDiagramTypeFiles()

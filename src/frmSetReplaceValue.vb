@@ -92,6 +92,7 @@ Public Class frmSetReplaceValue
         dgvRelpaceValueList.Visible = True
         dgvRelpaceValueList.SelectionMode = DataGridViewSelectionMode.CellSelect
         dgvRelpaceValueList.SetInitGrid()
+        AddHandler CType(dgvRelpaceValueList.DataSource, DataTable).ColumnChanging, AddressOf dtRelpaceValueList_ColumnChanging
 
 
         ' The variable combo is inserted first and the item combo second. Each insert shifts the
@@ -326,6 +327,27 @@ Public Class frmSetReplaceValue
             End If
         End With
 
+    End Sub
+
+    ''' <summary>
+    ''' 置換変数は SubCode で持つ（選んだ表示名 Value で渡されたときは、その設定の SubCode にする）
+    ''' </summary>
+    Private Sub dtRelpaceValueList_ColumnChanging(sender As Object, e As DataColumnChangeEventArgs)
+        If e.Column.ColumnName <> Column.colReplaceVariable Then Exit Sub
+        Dim drSetting() As DataRow = m_dtVariousSetting.Select("SubCode Like '" & Replace(paraVarious, "'", "''") & "%' AND Value = '" & Replace(e.ProposedValue & "", "'", "''") & "'")
+        If drSetting.Length > 0 Then e.ProposedValue = drSetting(0)("SubCode")
+    End Sub
+
+    ''' <summary>
+    ''' 置換変数の一覧には SubCode ではなく、その設定の表示名 Value を表示する
+    ''' </summary>
+    Private Sub dgvRelpaceValueList_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgvRelpaceValueList.CellFormatting
+        If dgvRelpaceValueList.Columns(e.ColumnIndex).DataPropertyName <> Column.colReplaceVariable Then Exit Sub
+        Dim drSetting() As DataRow = m_dtVariousSetting.Select("SubCode = '" & Replace(e.Value & "", "'", "''") & "'")
+        If drSetting.Length > 0 Then
+            e.Value = drSetting(0)("Value")
+            e.FormattingApplied = True
+        End If
     End Sub
 
     Private Sub tsmAddList_Click(sender As Object, e As EventArgs) Handles tsmAddList.Click

@@ -67,7 +67,7 @@ Public Class uctItemDataList
     End Property
 
     ''' <summary>
-    ''' 行追加(選択行の下)
+    ''' 行追加(末尾)
     ''' </summary>
     Private Sub tsmDataListAdd_Click(sender As Object, e As EventArgs) Handles tsmDataListAdd.Click
         Dim drNew As DataRow = dtList.NewRow
@@ -81,7 +81,7 @@ Public Class uctItemDataList
     ''' </summary>
     Private Sub tsmDataListDel_Click(sender As Object, e As EventArgs) Handles tsmDataListDel.Click
         If dgvItemList.CurrentRow Is Nothing Then Return
-        dtList.Rows.Remove(CType(dgvItemList.CurrentRow.DataBoundItem, DataRowView).Row)
+        CType(dgvItemList.CurrentRow.DataBoundItem, DataRowView).Row.Delete()
     End Sub
 
     Private Sub tsmDataListUp_Click(sender As Object, e As EventArgs) Handles tsmDataListUp.Click

@@ -37,6 +37,7 @@ Namespace ProDMCommonAddin
         Public Sub SetInitGrid()
             Dim dt As New DataTable
             Me.AutoGenerateColumns = False
+            Me.DataSource = Nothing
             Me.Columns.Clear()
 
             For intCol As Integer = 0 To ColName.Length - 1

@@ -15,6 +15,7 @@ Public Class AppHarness
     Public Shared ReadOnly Answers As New Queue(Of Boolean)
     Private Shared ReadOnly pDialogActions As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private Shared pTimer As Timer
+    Private Shared pDialogError As Exception
     Private Shared pLogConfigured As Boolean
 
     ''' <summary>A fresh HOME-like config folder and a clean registry, then the start-up steps.</summary>
@@ -58,7 +59,7 @@ Public Class AppHarness
         gDa.Connect(gSe.DBConnString)
     End Sub
 
-    ''' <summary>Closes every open form and the connection.</summary>
+    ''' <summary>Closes every open form and the connection, then rethrows what a dialog action threw.</summary>
     Public Shared Sub Stop_()
         For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList
             objForm.Dispose()
@@ -70,12 +71,50 @@ Public Class AppHarness
             End Try
             gDa = Nothing
         End If
+        If pDialogError IsNot Nothing Then
+            Dim ex As Exception = pDialogError
+            pDialogError = Nothing
+            Throw New Exception("dialog action failed", ex)
+        End If
     End Sub
 
     ''' <summary>Runs p_action on the next shown form of type T (e.g. a dialog opened with ShowDialog),
-    ''' posted to the dialog's own loop so that message boxes and dialogs it raises are answered too.</summary>
+    ''' posted to the dialog's own loop so that message boxes and dialogs it raises are answered too;
+    ''' then closes the dialog if still open. What the action throws (the loop would swallow it) is
+    ''' rethrown by Stop_, which each test's Dispose calls.</summary>
     Public Shared Sub OnDialog(Of T As Form)(p_action As Action(Of T))
-        pDialogActions.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) p_action(CType(f, T))))
+        pDialogActions.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T),
+            Sub(f)
+                Try
+                    p_action(CType(f, T))
+                Catch ex As Exception
+                    If pDialogError Is Nothing Then pDialogError = ex
+                Finally
+                    If f.Visible Then f.Close()
+                End Try
+            End Sub))
+    End Sub
+
+    ''' <summary>Answers the next file dialog with p_strPath (Mono's dialog form, through its Open button handler,
+    ''' once its view shows the file's folder: a view folder that does not exist would be refused first).</summary>
+    Public Shared Sub PickFile(p_strPath As String)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                     If f.Visible AndAlso f.GetType.Name = "DialogForm" Then
+                                         tmr.Stop()
+                                         Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+                                         Dim dlg As Object = f.GetType.GetField("owner", flags).GetValue(f)
+                                         Dim objView As Object = GetType(FileDialog).GetField("mwfFileView", flags).GetValue(dlg)
+                                         objView.GetType.GetMethod("ChangeDirectory", flags Or BindingFlags.Public, Nothing, {GetType(Object), GetType(String), GetType(String)}, Nothing) _
+                                             .Invoke(objView, {Nothing, Path.GetDirectoryName(p_strPath), GetType(FileDialog).GetProperty("CustomFilter", flags).GetValue(dlg)})
+                                         CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = p_strPath
+                                         GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(dlg, {Nothing, EventArgs.Empty})
+                                         Return
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
     End Sub
 
     ''' <summary>Starts the timer that answers message boxes and runs the dialog actions.</summary>

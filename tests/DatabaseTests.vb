@@ -23,6 +23,7 @@ Public Class DatabaseTests
 
         frm.txtPaleltteName.Text = "MyCollection.MySubject"
         frm.cmdOK.PerformClick()
+        Assert.Contains("図形タイプ" & vbTab & ":　" & drLast("Name").ToString & vbCrLf, AppHarness.Messages.Last)
         Assert.Contains("MyCollection.MySubject", AppHarness.Messages.Last)
         Assert.Equal("MyCollection.MySubject", AppHarness.Query("SELECT DefaultPalette FROM DiagramType WHERE Id = " & drLast("Id").ToString).Rows(0)(0))
     End Sub

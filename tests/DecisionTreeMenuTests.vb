@@ -18,7 +18,7 @@ Public Class DecisionTreeMenuTests
     Public Sub AddEditAndDeleteQuestionsFromTheMenu()
         AppHarness.StartFresh("HACCP")
         Dim intShown As Integer
-        ReportTests.Drive(Of frmDecisionTreeMenu)(
+        AppHarness.OnDialog(Of frmDecisionTreeMenu)(
             Sub(f)
                 intShown = f.dgvQuestion.Rows.Count
                 f.uctQuestionDisplayId.txtValue.Text = "Q4"
@@ -37,7 +37,6 @@ Public Class DecisionTreeMenuTests
         Dim frm As New frmMainMenu
         frm.Show()
         frm.cmdDecTreeMainte.PerformClick()
-        ReportTests.ThrowDriveError()
 
         Assert.Equal(3, intShown)
         Assert.Equal("Q1:温度管理は必要か,Q2:記録は残すか,Q4:加熱工程はあるか", Questions())

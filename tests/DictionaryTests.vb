@@ -108,7 +108,7 @@ Public Class DictionaryTests
         For Each actEdit As Action(Of IXLWorksheet) In New Action(Of IXLWorksheet)() {
                 Sub(ws) ws.Cell(3, 3).Value = "0001",
                 Sub(ws) ws.Cell(2, 9).Value = New String("長"c, 21),
-                Sub(ws) ws.Workbook.Worksheet("DicConfigItem").Cell(13, 7).Value = "騒音"}
+                Sub(ws) ws.Workbook.Worksheet("DicConfigItem").Cell(15, 7).Value = "騒音"}
             export()
             editSheet(actEdit)
             Dim frm As frmDictionaryImport = importForm(pFile)
@@ -121,6 +121,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub DictionaryScreenFiltersEditsAndSavesAShape()
         AppHarness.StartFresh("BPR")
+        AppHarness.Query("UPDATE GroupShapeList SET DictionaryFlag = 1 WHERE ShapeId = 1002")
         Dim frm As New frmDictionary
         frm.Show()
         Dim dgv As ProDMCommonAddin.cmpDataGridView4List = frm.dgvDictionary
@@ -143,6 +144,12 @@ Public Class DictionaryTests
         Assert.Equal({"1001|0|bp_DecTree200101000008|1-1-2", "1001|0|bp_DictionaryGroupID|G01", "1001|0|bp_DictionaryNumber|0001",
                       "1001|0|bp_UserDefine200101000001|鈴木", "1001|0|bp_UserDefine200101000002|毎日", "1001|0|bp_UserDefine200101000004|温度,異物",
                       "1001|1|bp_DictionaryNumber|0003"}, rowsOf(AppHarness.Query(SQL_DICTIONARY)))
+
+        ' scrolled to the right, another shape is chosen
+        dgv.CurrentCell = dgv.Rows(0).Cells(dgv.Columns.Count - 1)
+        frm.uctDictionaryShape.ddlValue.SelectedIndex = 1
+        Assert.Equal("判断", frm.uctDictionaryShape.ddlValue.Text)
+        Assert.Equal(0, dgv.Rows.Count)
     End Sub
 
     <Fact>
@@ -156,7 +163,8 @@ Public Class DictionaryTests
                 ({"bp_DictionaryNumber", "0001", "同一の辞書グループIDと辞書番号の組み合わせは登録できません"}),
                 ({"bp_DictionaryNumber", "", "辞書番号が未入力です"}),
                 ({"bp_DictionaryGroupID", New String("G"c, 21), "辞書グループIDの桁数が不正です"}),
-                ({"bp_UserDefine200101000009", "1.5", "数量の入力条件(数字、半角文字など)に合致していません"})}
+                ({"bp_UserDefine200101000009", "1.5", "数量の入力条件(数字、半角文字など)に合致していません"}),
+                ({"bp_UserDefine200101000004", "温度,騒音", "確認事項のリストに存在しないデータです。"})}
             Dim strOld As String = dgv.Rows(1).Cells(strCase(0)).Value.ToString
             dgv.Rows(1).Cells(strCase(0)).Value = strCase(1)
             frm.cmdOk.PerformClick()

@@ -82,30 +82,28 @@ Public Class GroupShapeTests
     <Fact>
     Public Sub EditItemSavesToGroupAndMemberShapes()
         Dim frm As frmGroupShapeList = ShowList()
-        AppHarness.RightClick(frm.trvGroupItem, Node(frm, "2:18"))
+        AppHarness.RightClick(frm.trvGroupItem, Node(frm, "2:17"))
         Dim strType As String = Nothing
         AppHarness.OnDialog(Of frmGroupShapeItem)(
             Sub(f)
                 strType = f.uctItemType.ddlValue.Text
-                f.uctItemName.txtValue.Text = "影響"
+                f.uctItemName.txtValue.Text = "頻度2"
                 f.uctItemAttribute.optHide.Checked = True
                 f.uctInputLength.txtValue.Text = "4"
-                Dim dt As DataTable = CType(CType(f.uctItemDataList.dgvItemList.DataSource, BindingSource).DataSource, DataTable)
-                Dim drNew As DataRow = dt.NewRow()
-                drNew("Value") = "中"
-                dt.Rows.Add(drNew)
+                f.uctItemDataList.dgvItemList.CurrentCell = f.uctItemDataList.dgvItemList.Rows(0).Cells("Value")
+                f.uctItemDataList.tsmDataListDel.PerformClick()
                 f.cmdOk.PerformClick()
             End Sub)
         frm.tsmEditExtItem.PerformClick()
 
         Assert.Equal("拡張ラジオボタン", strType)
-        Assert.Equal("影響,Hide,4", AppHarness.Value("SELECT DispName || ',' || Attribute || ',' || Length FROM GroupItem WHERE ShapeId = 2 AND Id = 18"))
-        Assert.Equal("影響,影響", AppHarness.Value("SELECT group_concat(DispName) FROM Item WHERE Id = 18 AND ShapeId IN (1001, 1002)"))
-        Assert.Equal("大,小,中", AppHarness.Value("SELECT group_concat(Value) FROM (SELECT Value FROM GroupItemList WHERE ShapeId = 2 AND ItemId = 18 ORDER BY Id)"))
-        Assert.Equal("3", AppHarness.Value("SELECT count(*) FROM ItemList WHERE ShapeId = 1002 AND ItemId = 18"))
-        ' the item is a cross-matrix axis: the changed list is warned about
+        Assert.Equal("頻度2,Hide,4", AppHarness.Value("SELECT DispName || ',' || Attribute || ',' || Length FROM GroupItem WHERE ShapeId = 2 AND Id = 17"))
+        Assert.Equal("頻度2,頻度2", AppHarness.Value("SELECT group_concat(DispName) FROM Item WHERE Id = 17 AND ShapeId IN (1001, 1002)"))
+        Assert.Equal("毎週,毎月", AppHarness.Value("SELECT group_concat(Value) FROM (SELECT Value FROM GroupItemList WHERE ShapeId = 2 AND ItemId = 17 ORDER BY Id)"))
+        Assert.Equal("2", AppHarness.Value("SELECT count(*) FROM ItemList WHERE ShapeId = 1002 AND ItemId = 17"))
+        ' the item is a cross-matrix axis: the deleted list value is warned about
         Assert.Contains(AppHarness.Messages, Function(m) m.Contains("[リスク評価]の軸項目"))
-        Assert.Equal("影響", Node(frm, "2:18").Text)
+        Assert.Equal("頻度2", Node(frm, "2:17").Text)
     End Sub
 
     <Fact>
@@ -178,6 +176,13 @@ Public Class GroupShapeTests
         Assert.Equal("拡張,Hide,ExtItem1", AppHarness.Value("SELECT DispName || ',' || Attribute || ',' || Name FROM GroupItem WHERE ShapeId = 2 AND Id = 14"))
         Assert.Equal("拡張,拡張", AppHarness.Value("SELECT group_concat(DispName) FROM Item WHERE Id = 14 AND ShapeId IN (1001, 1002)"))
         Assert.Equal("拡張", Node(frm, "2:14").Text)
+
+        ' a system tab's use can't be changed
+        AppHarness.RightClick(frm.trvGroupItem, Node(frm, "2:6"))
+        Dim blAttributeOpen As Boolean = True
+        AppHarness.OnDialog(Of frmGroupTabAndExtClass)(Sub(f) blAttributeOpen = f.uctItemAttribute.Enabled)
+        frm.tsmEditTab.PerformClick()
+        Assert.False(blAttributeOpen)
     End Sub
 
     <Fact>

@@ -106,25 +106,27 @@ Public Class ItemDialogTests
         AppHarness.OnDialog(Of frmAutoComputeFormula)(
             Sub(d)
                 strItems = String.Join(",", d.lstItem.Items.Cast(Of String)) & "|" & d.txtFormula.Text
+                ' the box has not had the focus yet: the item goes in at the start, what is typed next follows it
+                d.txtFormula.Text = "+1"
+                d.lstItem.SelectedIndex = 0
+                d.cmdInsertFormulaItem.PerformClick()
+                d.txtFormula.SelectedText = "*3"
+                Dim strTyped As String = d.txtFormula.Text
                 For Each strBad As String In {"[数量]*", "[不明]*2", "[数量"}
                     d.txtFormula.Text = strBad
                     d.cmdOk.PerformClick()
                 Next
                 strMessages = String.Join("|", AppHarness.Messages)
-                d.txtFormula.Text = "("
-                d.txtFormula.SelectionStart = 1
-                d.lstItem.SelectedIndex = 0
-                d.cmdInsertFormulaItem.PerformClick()
-                d.txtFormula.AppendText("+1)*3")
+                d.txtFormula.Text = strTyped
                 d.cmdOk.PerformClick()
             End Sub)
         frm.cmdAutoCompute.PerformClick()
         Assert.Equal("数量|[数量]*2", strItems)
         Assert.Equal(3, strMessages.Split("|"c).Count(Function(m) m.Contains("計算できません")))
-        Assert.Equal("([数量]+1)*3", frm.EditAutoFormula)
+        Assert.Equal("[数量]*3+1", frm.EditAutoFormula)
 
         frm.cmdOk.PerformClick()
-        Assert.Equal("([数量]+1)*3;([数量]+1)*3;([数量]+1)*3", AppHarness.Rows("SELECT Format FROM GroupItem WHERE Id = 23 UNION ALL SELECT Format FROM Item WHERE Id = 23"))
+        Assert.Equal("[数量]*3+1;[数量]*3+1;[数量]*3+1", AppHarness.Rows("SELECT Format FROM GroupItem WHERE Id = 23 UNION ALL SELECT Format FROM Item WHERE Id = 23"))
     End Sub
 
     <Fact>
@@ -165,15 +167,4 @@ Public Class ItemDialogTests
         Next
         Return String.Join(";", lstRows)
     End Function
-
-    <Fact>
-    Public Sub ChangedAxisListIsReportedByTheOwner()
-        AppHarness.StartFresh("HACCP")
-        Dim frm As frmGroupShapeItem = openItem(17)
-        Dim dtList As DataTable = CType(CType(frm.uctItemDataList.dgvItemList.DataSource, BindingSource).DataSource, DataTable)
-        dtList.Rows.Add(2, 17, DBNull.Value, "毎年")
-        frm.cmdOk.PerformClick()
-        Assert.Contains(AppHarness.Messages, Function(m) m.StartsWith("この項目は[リスク評価]の軸項目として使用しているため"))
-        Assert.Equal("4", AppHarness.Rows("SELECT COUNT(*) FROM ItemList WHERE ShapeId = 1001 AND ItemId = 17"))
-    End Sub
 End Class

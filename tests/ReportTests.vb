@@ -1,55 +1,11 @@
 Imports System.IO.Compression
-Imports System.Reflection
 
 ''' <summary>Issue "Reports": layout, output setting, template restore/reset, other settings.</summary>
 Public Class ReportTests
     Implements IDisposable
 
-    Private Shared pError As Exception
-
     Public Sub Dispose() Implements IDisposable.Dispose
         AppHarness.Stop_()
-    End Sub
-
-    ''' <summary>Runs p_action on the next modal T, keeps what it throws for ThrowDriveError, then closes it if still open.</summary>
-    Friend Shared Sub Drive(Of T As Form)(p_action As Action(Of T))
-        pError = Nothing
-        AppHarness.OnDialog(Of T)(
-            Sub(f)
-                Try
-                    p_action(f)
-                Catch ex As Exception
-                    pError = ex
-                Finally
-                    If f.Visible Then f.Close()
-                End Try
-            End Sub)
-    End Sub
-
-    Friend Shared Sub ThrowDriveError()
-        If pError IsNot Nothing Then Throw New Exception("dialog action failed", pError)
-    End Sub
-
-    ''' <summary>Answers the next file dialog with p_strPath (Mono's dialog form, through its Open button handler,
-    ''' once its view shows the file's folder: a view folder that does not exist would be refused first).</summary>
-    Private Shared Sub PickFile(p_strPath As String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                     If f.Visible AndAlso f.GetType.Name = "DialogForm" Then
-                                         tmr.Stop()
-                                         Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-                                         Dim dlg As Object = f.GetType.GetField("owner", flags).GetValue(f)
-                                         Dim objView As Object = GetType(FileDialog).GetField("mwfFileView", flags).GetValue(dlg)
-                                         objView.GetType.GetMethod("ChangeDirectory", flags Or BindingFlags.Public, Nothing, {GetType(Object), GetType(String), GetType(String)}, Nothing) _
-                                             .Invoke(objView, {Nothing, Path.GetDirectoryName(p_strPath), GetType(FileDialog).GetProperty("CustomFilter", flags).GetValue(dlg)})
-                                         CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = p_strPath
-                                         GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(dlg, {Nothing, EventArgs.Empty})
-                                         Return
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
     End Sub
 
     Private Shared Function ConfigFile(p_strName As String) As String
@@ -87,7 +43,7 @@ Public Class ReportTests
         AppHarness.StartFresh("BPR")
         Dim strItems As String = Nothing
         Dim strPath As String = Nothing
-        Drive(Of frmSelectReportFile)(
+        AppHarness.OnDialog(Of frmSelectReportFile)(
             Sub(f)
                 strItems = String.Join(",", f.uctExcelFiles.ddlValue.Items.Cast(Of DataRowView).Select(Function(r) r("Name").ToString))
                 ' nothing picked: nothing happens
@@ -102,7 +58,6 @@ Public Class ReportTests
         Dim frm As New frmMainMenu
         frm.Show()
         frm.cmdReportRayOut.PerformClick()
-        ThrowDriveError()
 
         Assert.Equal("Report01.xlsx,Report02.xlsx", strItems)
         ' the path handed to the shell names the extracted template (MONO_IOMAP maps the "\")
@@ -128,15 +83,22 @@ Public Class ReportTests
         Assert.Equal({CStr(Localize("TemplateFileIsOpen"))}, AppHarness.Messages)
         Assert.True(frmSelect.Visible)
 
-        Dim strNames As String = Nothing
-        Drive(Of frmSetReplaceValue)(
+        Dim strNames As String = Nothing, strShown As String = Nothing
+        AppHarness.OnDialog(Of frmSetReplaceValue)(
             Sub(f)
-                Dim dt As DataTable = f.dgvRelpaceValueList.DataSource
-                AppHarness.WaitUntil(Function() dt.Rows.Count = 3)
-                dt.Rows(0)("ReplaceVariable") = "0201"
+                Dim dgv As DataGridView = f.dgvRelpaceValueList
+                AppHarness.WaitUntil(Function() dgv.Rows.Count = 3)
+                ' each row shows its setting's name; the user picks あり for 毎日
+                Dim intCol As Integer = dgv.Columns.Cast(Of DataGridViewColumn).First(Function(c) TypeOf c Is DataGridViewComboBoxColumn AndAlso c.DataPropertyName = "ReplaceVariable").Index
+                strShown = String.Join(",", dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(intCol).FormattedValue))
+                dgv.CurrentCell = dgv.Rows(0).Cells(intCol)
+                dgv.BeginEdit(True)
+                Dim cmb As ComboBox = CType(dgv.EditingControl, ComboBox)
+                cmb.SelectedIndex = cmb.FindStringExact("あり")
+                dgv.EndEdit()
                 f.cmdOK.PerformClick()
             End Sub)
-        Drive(Of frmReportItemOrder)(
+        AppHarness.OnDialog(Of frmReportItemOrder)(
             Sub(f)
                 Assert.Equal("Report01.xlsx", f.uctExcelFileName.txtValue.Text)
                 strNames = String.Join(",", f.dgvListConfigItem.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(f.colReportDispName.Index).Value.ToString))
@@ -150,9 +112,9 @@ Public Class ReportTests
                 f.cmdOk.PerformClick()
             End Sub)
         frmSelect.cmdOk.PerformClick()
-        ThrowDriveError()
 
         Assert.Equal("図形番号,担当,頻度,影響度", strNames)
+        Assert.Equal("高,中,低", strShown)
         Assert.Equal("bp_UserDefine200101000001,bp_ShapeNumber,bp_UserDefine200101000002,bp_UserDefine200101000003", ListOrder("1"))
         Assert.Equal("毎日=%0201%,毎週=%0102%,毎月=%0103%", AppHarness.Query("SELECT EditData FROM ListConfigItem WHERE DrawTypeID = 1 AND CustomDataName = 'bp_UserDefine200101000002'").Rows(0)(0))
         Assert.Equal(0L, AppHarness.Query("SELECT OutputKind FROM ListConfigItem WHERE DrawTypeID = 1 AND CustomDataName = 'bp_UserDefine200101000003'").Rows(0)(0))
@@ -177,7 +139,7 @@ Public Class ReportTests
 
         Dim frm As New frmSelectReportFile(frmSelectReportFile.Mode.Layout)
         frm.Show()
-        PickFile(strIgb)
+        AppHarness.PickFile(strIgb)
         frm.cmdRestoreTemplate.PerformClick()
         Assert.Equal(bytRestored, File.ReadAllBytes(ConfigFile("Report01.xlsx")))
         Assert.Equal("Report01.xlsxを更新しました。", AppHarness.Messages.Last)
@@ -200,7 +162,7 @@ Public Class ReportTests
 
         Dim frm As New frmSelectReportFile(frmSelectReportFile.Mode.Layout)
         frm.Show()
-        PickFile(strIgb)
+        AppHarness.PickFile(strIgb)
         frm.cmdRestoreTemplate.PerformClick()
         Assert.Equal("指定された配布ファイルは互換性のないバージョンで作られています。", AppHarness.Messages.Last)
         Assert.Equal(bytDefault, File.ReadAllBytes(ConfigFile("Report01.xlsx")))

@@ -245,7 +245,7 @@ INSERT INTO GroupItem (ShapeId, Id, Genre, Name, DispName, Type, Attribute, Inpu
   (2, 14, 1, 'ExtItem1', '拡張項目', 9, 'Enable', '', '', 0, '', 2, 0, 0, 1, 1, 0, 0, NULL, NULL),
   (2, 15, 1, 'Class1', '分類1', 18, 'Enable', '', '', 0, '', 1, 2, 14, 1, 1, 0, 0, NULL, NULL),
   (2, 16, 1, 'bp_UserDefine200101000001', '担当', 11, 'Enable', '1', '', 20, 'bp_UserDefine200101000001', 1, 2, 15, 1, 1, 0, 1, NULL, '担当者'),
-  (2, 17, 1, 'bp_UserDefine200101000002', '頻度', 13, 'Enable', '', '', 10, 'bp_UserDefine200101000002', 2, 2, 15, 1, 1, 0, 0, NULL, NULL),
+  (2, 17, 1, 'bp_UserDefine200101000002', '頻度', 19, 'Enable', '', '', 10, 'bp_UserDefine200101000002', 2, 2, 15, 1, 1, 0, 0, NULL, NULL),
   (2, 18, 1, 'bp_UserDefine200101000003', '影響度', 19, 'Enable', '', '', 10, 'bp_UserDefine200101000003', 3, 2, 15, 1, 1, 0, 0, NULL, NULL),
   (2, 19, 1, 'bp_UserDefine200101000004', '確認事項', 14, 'Enable', '', '', 10, 'bp_UserDefine200101000004', 4, 2, 15, 1, 1, 0, 0, NULL, NULL),
   (2, 20, 1, 'bp_UserDefine200101000005', '備考', 12, 'Enable', '', '', 200, 'bp_UserDefine200101000005', 5, 2, 15, 1, 1, 0, 0, NULL, NULL),
