@@ -2,5 +2,4 @@
 ''' 図形項目のクロスマトリクス(ItemCrossMatrix)
 ''' </summary>
 Public Class clsTableItemCrossMatrix
-    Public Const TABLENAME As String = "ItemCrossMatrix"
 End Class

@@ -16,15 +16,16 @@ Public Class AppHarness
     Private Shared ReadOnly pDialogActions As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private Shared pTimer As Timer
     Private Shared pDialogError As Exception
+    Private Shared pHome As String
     Private Shared pLogConfigured As Boolean
 
     ''' <summary>A fresh HOME-like config folder and a clean registry, then the start-up steps.</summary>
     Public Shared Sub StartFresh(Optional p_strProduct As String = "BPR")
-        Stop_()
+        Finish()
         Answers.Clear()
-        Dim strHome As String = Path.Combine(Path.GetTempPath(), "prodm-" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(strHome)
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", strHome)
+        pHome = Path.Combine(Path.GetTempPath(), "prodm-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(pHome)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", pHome)
         Registry.CurrentUser.DeleteSubKeyTree("Software\VB and VBA Program Settings\ProDMAdministratorkit_" & p_strProduct, False)
         ProDMCommonAddin.clsRegistry.DistributeInfo.setTestFolder(p_strProduct, "")
         Start(p_strProduct)
@@ -59,6 +60,21 @@ Public Class AppHarness
         gDa.Connect(gSe.DBConnString)
     End Sub
 
+    ''' <summary>Adds the rows of Fixtures.sql that only some tests' branches need.</summary>
+    Public Shared Sub ApplyFixtures()
+        gDa.CreateCommand().Execute(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Fixtures.sql")))
+    End Sub
+
+    ''' <summary>Ends a test: Stop_, then removes the config folder that StartFresh made.</summary>
+    Public Shared Sub Finish()
+        Try
+            Stop_()
+        Finally
+            If pHome IsNot Nothing Then Directory.Delete(pHome, True)
+            pHome = Nothing
+        End Try
+    End Sub
+
     ''' <summary>Closes every open form and the connection, then rethrows what a dialog action threw.</summary>
     Public Shared Sub Stop_()
         For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -81,7 +97,7 @@ Public Class AppHarness
     ''' <summary>Runs p_action on the next shown form of type T (e.g. a dialog opened with ShowDialog),
     ''' posted to the dialog's own loop so that message boxes and dialogs it raises are answered too;
     ''' then closes the dialog if still open. What the action throws (the loop would swallow it) is
-    ''' rethrown by Stop_, which each test's Dispose calls.</summary>
+    ''' rethrown by Stop_ (through Finish in each test's Dispose).</summary>
     Public Shared Sub OnDialog(Of T As Form)(p_action As Action(Of T))
         pDialogActions.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T),
             Sub(f)

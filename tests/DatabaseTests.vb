@@ -7,7 +7,7 @@ Public Class DatabaseTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
     End Sub
 
     <Fact>

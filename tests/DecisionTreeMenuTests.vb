@@ -3,7 +3,7 @@ Public Class DecisionTreeMenuTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
     End Sub
 
     Private Shared Function Questions() As String
@@ -17,6 +17,7 @@ Public Class DecisionTreeMenuTests
     <Fact>
     Public Sub AddEditAndDeleteQuestionsFromTheMenu()
         AppHarness.StartFresh("HACCP")
+        AppHarness.ApplyFixtures()
         Dim intShown As Integer
         AppHarness.OnDialog(Of frmDecisionTreeMenu)(
             Sub(f)
@@ -46,6 +47,7 @@ Public Class DecisionTreeMenuTests
     <Fact>
     Public Sub RefusesBlankDuplicateAndUsedQuestions()
         AppHarness.StartFresh("HACCP")
+        AppHarness.ApplyFixtures()
         Dim frm As New frmDecisionTreeMenu
         frm.Show()
         Dim strBefore As String = Questions()

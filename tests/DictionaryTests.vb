@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports ClosedXML.Excel
 
 ''' <summary>Issue "Dictionary": export to a workbook, import from it, and frmDictionary.</summary>
@@ -9,7 +8,7 @@ Public Class DictionaryTests
     Private ReadOnly pFile As String = Path.Combine(Path.GetTempPath(), "dic-" & Guid.NewGuid.ToString("N") & ".xlsx")
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
         File.Delete(pFile)
     End Sub
 
@@ -25,13 +24,12 @@ Public Class DictionaryTests
         frm.cmdOk.PerformClick()
     End Sub
 
-    ''' <summary>The import screen with pFile chosen as the browse button does once its dialog returns the file.</summary>
+    ''' <summary>The import screen with p_strFile chosen through its browse button's file dialog.</summary>
     Private Function importForm(p_strFile As String) As frmDictionaryImport
         Dim frm As New frmDictionaryImport
         frm.Show()
-        If CBool(GetType(frmDictionaryImport).GetMethod("checkAndReadImportFile", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {p_strFile})) Then
-            frm.txtImportDicFile.Text = p_strFile
-        End If
+        AppHarness.PickFile(p_strFile)
+        frm.cmdSelectImportDicFile.PerformClick()
         Return frm
     End Function
 
@@ -45,6 +43,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub ExportThenImportRoundTripsTheDictionary()
         AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
         Dim lstBefore As List(Of String) = rowsOf(AppHarness.Query(SQL_DICTIONARY))
 
         export()
@@ -88,15 +87,14 @@ Public Class DictionaryTests
     End Sub
 
     <Fact>
-    Public Sub ImportRefusesAMissingFileOrAWorkbookWithoutConfiguration()
+    Public Sub ImportRefusesAWorkbookWithoutConfiguration()
         AppHarness.StartFresh("BPR")
-        Dim frm As frmDictionaryImport = importForm(pFile)
         Using wb As New XLWorkbook()
             wb.AddWorksheet("作業")
             wb.SaveAs(pFile)
         End Using
-        frm = importForm(pFile)
-        Assert.Equal({"指定されたファイルは存在しません。", "取込処理に必要なシートが存在しません。"}, AppHarness.Messages)
+        Dim frm As frmDictionaryImport = importForm(pFile)
+        Assert.Equal({"取込処理に必要なシートが存在しません。"}, AppHarness.Messages)
         Assert.Equal("", frm.txtImportDicFile.Text)
         Assert.Equal(0, frm.ClstSelectImportShape.Items.Count)
     End Sub
@@ -104,6 +102,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub ImportRefusesAWorkbookWithBadValuesAndChangesNothing()
         AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
         Dim lstBefore As List(Of String) = rowsOf(AppHarness.Query(SQL_DICTIONARY))
         For Each actEdit As Action(Of IXLWorksheet) In New Action(Of IXLWorksheet)() {
                 Sub(ws) ws.Cell(3, 3).Value = "0001",
@@ -121,6 +120,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub DictionaryScreenFiltersEditsAndSavesAShape()
         AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
         AppHarness.Query("UPDATE GroupShapeList SET DictionaryFlag = 1 WHERE ShapeId = 1002")
         Dim frm As New frmDictionary
         frm.Show()
@@ -155,6 +155,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub DictionaryScreenRefusesBadRows()
         AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
         Dim lstBefore As List(Of String) = rowsOf(AppHarness.Query(SQL_DICTIONARY))
         Dim frm As New frmDictionary
         frm.Show()

@@ -11,7 +11,7 @@ Public Class DistFileTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
         Directory.Delete(pTemp, True)
     End Sub
 
@@ -188,6 +188,7 @@ Public Class DistFileTests
     <Fact>
     Public Sub ImportOfOlderPackageUpdatesItToCurrentVersion()
         AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
         Dim strPackage As String = makePackage("4.0.0", "BPR@4.0.0", True)
         import(strPackage)
         Assert.Equal("配布ファイルの取り込みに成功しました。", AppHarness.Messages.Last)
@@ -197,6 +198,7 @@ Public Class DistFileTests
     <Fact>
     Public Sub StartOnOlderConfigurationUpdatesIt()
         AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
         AppHarness.Stop_()
         makeOldDatabase(Path.Combine(gSe.AdminKitConfigFolder, "definition.db3"))
         clsXMLUtil.editFileElementValue(Path.Combine(gSe.AdminKitConfigFolder, "distributionInfo.xml"), "version", "4.2.0")

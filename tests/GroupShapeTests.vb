@@ -3,7 +3,7 @@ Public Class GroupShapeTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
     End Sub
 
     Private Shared Function ShowList(Optional p_strProduct As String = "BPR") As frmGroupShapeList
@@ -244,6 +244,7 @@ Public Class GroupShapeTests
     <Fact>
     Public Sub DeleteItemAndProcessInfoSubtree()
         Dim frm As frmGroupShapeList = ShowList()
+        AppHarness.ApplyFixtures()
         ' 備考 is only in a report column flagged as deleted: that column goes and List1 is renumbered
         AppHarness.RightClick(frm.trvGroupItem, Node(frm, "2:20"))
         frm.tsmDeleteExtItem.PerformClick()
@@ -348,6 +349,7 @@ Public Class GroupShapeTests
     <Fact>
     Public Sub ShapeNumberDisplaySettingOfGroup()
         Dim frm As frmGroupShapeList = ShowList()
+        AppHarness.ApplyFixtures()
         AppHarness.RightClick(frm.trvGroupItem, Node(frm, "業務"))
         AppHarness.OnDialog(Of frmSettingShapeNoDisp)(Sub(f)
                                                           f.uctZeroPaddingLength.txtValue.Text = "7"

@@ -3,7 +3,7 @@ Public Class ItemDialogTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
     End Sub
 
     ''' <summary>Opens a group item of group 2 the way frmGroupShapeList does.</summary>
@@ -21,6 +21,7 @@ Public Class ItemDialogTests
     <Fact>
     Public Sub DecisionTreeIsSavedToGroupAndMembersAndReopens()
         AppHarness.StartFresh("HACCP")
+        AppHarness.ApplyFixtures()
         Dim frm As frmGroupShapeItem = openItem(25)
         Assert.True(frm.cmdDecTree.Visible)
         Dim strBefore As String = Nothing
@@ -57,6 +58,7 @@ Public Class ItemDialogTests
     <Fact>
     Public Sub DecisionTreeNumbersYesNoPathsAndEmptyTreeIsRefused()
         AppHarness.StartFresh("HACCP")
+        AppHarness.ApplyFixtures()
         Dim frm As frmGroupShapeItem = openItem(25)
         Dim strPaths As String = Nothing
         Dim blYesValueOpen As Boolean

@@ -4,8 +4,12 @@ Imports System.IO.Compression
 Public Class ReportTests
     Implements IDisposable
 
+    ''' <summary>The package MakeIgb made, removed with the test.</summary>
+    Private pIgb As String
+
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
+        If pIgb IsNot Nothing Then File.Delete(pIgb)
     End Sub
 
     Private Shared Function ConfigFile(p_strName As String) As String
@@ -13,8 +17,9 @@ Public Class ReportTests
     End Function
 
     ''' <summary>A copy of the default distribution file with Report01.xlsx and the version replaced.</summary>
-    Private Shared Function MakeIgb(p_bytTemplate As Byte(), p_strVersion As String) As String
+    Private Function MakeIgb(p_bytTemplate As Byte(), p_strVersion As String) As String
         Dim strPath As String = Path.Combine(Path.GetTempPath(), "prodm-" & Guid.NewGuid.ToString("N") & ".igb")
+        pIgb = strPath
         File.Copy(gSe.DefaultDistFile, strPath)
         Using zip As ZipArchive = ZipFile.Open(strPath, ZipArchiveMode.Update)
             zip.GetEntry("ConfigData/Report01.xlsx").Delete()
@@ -70,6 +75,7 @@ Public Class ReportTests
     <Fact>
     Public Sub OutputSettingReordersColumnsSetsReplaceValuesAndSaves()
         AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
         Dim frmSelect As New frmSelectReportFile(frmSelectReportFile.Mode.OutputSetting)
         frmSelect.Show()
         ' only templates whose order may be changed are offered

@@ -3,7 +3,7 @@ Public Class ShapeListTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
     End Sub
 
     Private Function openList() As frmShapeList

@@ -3,7 +3,40 @@ Public Class StartTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        AppHarness.Stop_()
+        AppHarness.Finish()
+    End Sub
+
+    ''' <summary>The start command: the built program under Mono with the product as its argument, in a fresh
+    ''' home and working folder, extracts the configuration and loads the main menu (seen in its log).</summary>
+    <Fact>
+    Public Sub StartCommandExtractsTheConfigurationAndOpensTheMainMenu()
+        Dim strExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory.Replace(Path.Combine("tests", "bin"), Path.Combine("src", "bin")), "ProDMAdminkit.exe")
+        Dim strLogs As String = Path.Combine(Path.GetDirectoryName(strExe), "logs")
+        Dim fncMenuLoads As Func(Of Integer) =
+            Function() If(Not Directory.Exists(strLogs), 0, Directory.GetFiles(strLogs, "HACCP_*").Sum(
+                Function(f)
+                    Using r As New StreamReader(New FileStream(f, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                        Return Text.RegularExpressions.Regex.Matches(r.ReadToEnd(), "\[frmMainMenu\] \[frmMainMenu_Load\] \[END\]").Count
+                    End Using
+                End Function))
+        Dim intBefore As Integer = fncMenuLoads()
+        Dim strHome As String = Path.Combine(Path.GetTempPath(), "prodm-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(strHome)
+        Dim objStart As New ProcessStartInfo("mono", """" & strExe & """ HACCP") With {.UseShellExecute = False, .WorkingDirectory = strHome}
+        objStart.EnvironmentVariables("HOME") = strHome
+        objStart.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(strHome, ".config")
+        Using objProcess As Process = Process.Start(objStart)
+            Try
+                AppHarness.WaitUntil(Function() objProcess.HasExited OrElse fncMenuLoads() > intBefore, 30000)
+                Assert.True(fncMenuLoads() > intBefore)
+                Assert.False(objProcess.HasExited)
+                Assert.True(File.Exists(Path.Combine(strHome, ".config", "ProDM", "AdminKit_HACCP", "Config", "definition.db3")))
+            Finally
+                If Not objProcess.HasExited Then objProcess.Kill()
+                objProcess.WaitForExit()
+                Directory.Delete(strHome, True)
+            End Try
+        End Using
     End Sub
 
     <Fact>

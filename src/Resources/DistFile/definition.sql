@@ -207,7 +207,6 @@ CREATE TABLE VariousSetting (
 INSERT INTO DiagramType (Id, Name, UseType, DefaultPalette, SystemDefaultPalette, DeleteFlag) VALUES
   (1, '業務フロー図', 1, 'ProDM.Flow', 'ProDM.Flow', 0),
   (2, '管理図', 1, 'Custom.Risk', 'ProDM.Risk', 0),
-  (3, '旧業務フロー図', 1, 'Old.Flow', 'Old.Flow', 1),
   (4, '帳票図', 2, 'ProDM.Report', 'ProDM.Report', 0);
 
 INSERT INTO GroupShape (Id, Name) VALUES
@@ -261,15 +260,6 @@ INSERT INTO GroupItemList (ShapeId, ItemId, Id, Value) VALUES
   (2, 19, 1, '温度'), (2, 19, 2, '湿度'), (2, 19, 3, '異物'),
   (2, 27, 1, '標準'), (2, 27, 2, '特殊');
 
-INSERT INTO QuestionList (Id, DisplayId, Content) VALUES
-  (1, 'Q1', '温度管理は必要か'),
-  (2, 'Q2', '記録は残すか'),
-  (3, 'Q3', '外部委託しているか');
-
-INSERT INTO GroupQuestionOrder (ShapeId, ItemId, QuestionOrderId, QuestionId, YesValue, NoValue) VALUES
-  (2, 25, '1', 1, '', '対象外'),
-  (2, 25, '1-1', 2, '重点管理', '一般管理');
-
 INSERT INTO GroupItemCrossMatrix (ShapeId, ItemId, X_ItemId, Y_ItemId, X_Value, Y_Value, Value) VALUES
   (2, 22, 17, 18, '毎日', '大', 'A'), (2, 22, 17, 18, '毎日', '小', 'B'),
   (2, 22, 17, 18, '毎週', '大', 'B'), (2, 22, 17, 18, '毎週', '小', 'C'),
@@ -286,39 +276,20 @@ SELECT s.ShapeId, g.Id, g.Genre, g.Name, g.DispName, g.Type, g.Attribute, g.Inpu
   FROM GroupItem g JOIN GroupShapeList s ON s.GroupId = g.ShapeId;
 INSERT INTO ItemList (ShapeId, ItemId, Id, Value)
 SELECT s.ShapeId, l.ItemId, l.Id, l.Value FROM GroupItemList l JOIN GroupShapeList s ON s.GroupId = l.ShapeId;
-INSERT INTO QuestionOrder (ShapeId, ItemId, QuestionOrderId, QuestionId, YesValue, NoValue)
-SELECT s.ShapeId, q.ItemId, q.QuestionOrderId, q.QuestionId, q.YesValue, q.NoValue FROM GroupQuestionOrder q JOIN GroupShapeList s ON s.GroupId = q.ShapeId;
 INSERT INTO ItemCrossMatrix (ShapeId, ItemId, X_ItemId, Y_ItemId, X_Value, Y_Value, Value)
 SELECT s.ShapeId, c.ItemId, c.X_ItemId, c.Y_ItemId, c.X_Value, c.Y_Value, c.Value FROM GroupItemCrossMatrix c JOIN GroupShapeList s ON s.GroupId = c.ShapeId
  ORDER BY s.ShapeId, c.rowid;
-
--- Dictionary of shape 1001 (DictionaryFlag 1): two rows. Check lists hold the chosen values joined by
--- MultiDataDelimiter; a decision tree holds its answer chain (1 = Yes, 2 = No).
-INSERT INTO DictionaryData (ShapeId, DictionaryId, CustomDataName, Value) VALUES
-  (1001, 0, 'bp_DictionaryGroupID', 'G01'),
-  (1001, 0, 'bp_DictionaryNumber', '0001'),
-  (1001, 0, 'bp_UserDefine200101000001', '山田'),
-  (1001, 0, 'bp_UserDefine200101000002', '毎日'),
-  (1001, 0, 'bp_UserDefine200101000004', '温度,異物'),
-  (1001, 0, 'bp_DecTree200101000008', '1-1-2'),
-  (1001, 1, 'bp_DictionaryGroupID', 'G01'),
-  (1001, 1, 'bp_DictionaryNumber', '0002'),
-  (1001, 1, 'bp_UserDefine200101000001', '佐藤'),
-  (1001, 1, 'bp_UserDefine200101000002', '毎週'),
-  (1001, 1, 'bp_UserDefine200101000004', '湿度'),
-  (1001, 1, 'bp_DecTree200101000008', '1-2');
 
 -- Report templates: Report02 (ExChangeOrderSettingFlag 1) is not offered for the item order setting.
 INSERT INTO ExcelFiles (Id, Name, OrgName, DiagramTypeID, PurposeID, ConditionFlag, HierarchyFlag, DeleteShapeAllFlag, TargetRiskNotUpdateFlag, ExChangeOrderSettingFlag) VALUES
   (1, 'Report01.xlsx', 'Report01.xlsx', 1, 1, 0, 0, 0, 0, 0),
   (2, 'Report02.xlsx', 'Report02.xlsx', 2, 1, 0, 0, 0, 0, 1);
 
--- List columns of the templates (DrawTypeID = ExcelFiles.Id). The 備考 row is flagged as deleted.
+-- List columns of the templates (DrawTypeID = ExcelFiles.Id).
 INSERT INTO ListConfigItem (ListName, DrawTypeID, CustomDataName, UniqueCustomDataName, ColNo, DataGetKind, EditData, ImportCheck, SpecialField, ImportTarget, OutputKind, SystemFlag, DeleteFlag) VALUES
   ('List1', 1, 'bp_ShapeNumber', 'bp_ShapeNumber', 1, 0, '', 1, 0, '', 1, 1, 0),
   ('List1', 1, 'bp_UserDefine200101000001', 'bp_UserDefine200101000001', 2, 0, '', 1, 0, '', 1, 0, 0),
   ('List1', 1, 'bp_UserDefine200101000002', 'bp_UserDefine200101000002', 3, 0, '毎日=%0101%,毎週=%0102%,毎月=%0103%', 1, 0, '', 1, 0, 0),
-  ('List1', 1, 'bp_UserDefine200101000005', 'bp_UserDefine200101000005', 4, 0, '', 1, 0, '0', 1, 0, 1),
   ('List1', 1, 'bp_UserDefine200101000003', 'bp_UserDefine200101000003', 5, 0, '', 1, 0, '', 1, 0, 0),
   ('List1', 2, 'bp_ShapeNumber', 'bp_ShapeNumber', 1, 0, '', 1, 0, '', 1, 1, 0),
   ('List1', 2, 'bp_DecTree200101000008', 'bp_DecTree200101000008', 2, 0, '', 1, 0, '', 1, 0, 0),
@@ -330,8 +301,6 @@ INSERT INTO VariousSetting (Code, SubCode, DisplayOrder, Value, Value2, Value3, 
   ('Report', '0102', 102, '中', NULL, NULL, NULL, NULL, '置換値'),
   ('Report', '0103', 103, '低', NULL, NULL, NULL, NULL, '置換値'),
   ('Report', '0201', 201, 'あり', NULL, NULL, NULL, NULL, '置換値'),
-  ('Report', '0202', 202, 'なし', NULL, NULL, NULL, NULL, '置換値'),
-  ('SHAPENODISP', '1001', 0, '4', NULL, NULL, NULL, NULL, NULL),
-  ('SHAPENODISP', '1002', 0, '4', NULL, NULL, NULL, NULL, NULL);
+  ('Report', '0202', 202, 'なし', NULL, NULL, NULL, NULL, '置換値');
 
 COMMIT;
