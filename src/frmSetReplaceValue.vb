@@ -350,6 +350,15 @@ Public Class frmSetReplaceValue
         End If
     End Sub
 
+    ''' <summary>
+    ''' 編集を始めたコンボには、その行の選択を表示する
+    ''' </summary>
+    Private Sub dgvRelpaceValueList_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgvRelpaceValueList.EditingControlShowing
+        If TypeOf e.Control Is ComboBox AndAlso Not IsDBNull(dgvRelpaceValueList.CurrentCell.Value) Then
+            CType(e.Control, ComboBox).SelectedValue = dgvRelpaceValueList.CurrentCell.Value
+        End If
+    End Sub
+
     Private Sub tsmAddList_Click(sender As Object, e As EventArgs) Handles tsmAddList.Click
         Dim dt As DataTable
         Dim dr As DataRow

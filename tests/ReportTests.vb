@@ -94,12 +94,13 @@ Public Class ReportTests
             Sub(f)
                 Dim dgv As DataGridView = f.dgvRelpaceValueList
                 AppHarness.WaitUntil(Function() dgv.Rows.Count = 3)
-                ' each row shows its setting's name; the user picks あり for 毎日
+                ' each row shows its setting's name, also when its choice is opened; the user picks あり for 毎日
                 Dim intCol As Integer = dgv.Columns.Cast(Of DataGridViewColumn).First(Function(c) TypeOf c Is DataGridViewComboBoxColumn AndAlso c.DataPropertyName = "ReplaceVariable").Index
                 strShown = String.Join(",", dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(intCol).FormattedValue))
                 dgv.CurrentCell = dgv.Rows(0).Cells(intCol)
                 dgv.BeginEdit(True)
                 Dim cmb As ComboBox = CType(dgv.EditingControl, ComboBox)
+                strShown &= "," & cmb.Text
                 cmb.SelectedIndex = cmb.FindStringExact("あり")
                 dgv.EndEdit()
                 f.cmdOK.PerformClick()
@@ -120,7 +121,7 @@ Public Class ReportTests
         frmSelect.cmdOk.PerformClick()
 
         Assert.Equal("図形番号,担当,頻度,影響度", strNames)
-        Assert.Equal("高,中,低", strShown)
+        Assert.Equal("高,中,低,高", strShown)
         Assert.Equal("bp_UserDefine200101000001,bp_ShapeNumber,bp_UserDefine200101000002,bp_UserDefine200101000003", ListOrder("1"))
         Assert.Equal("毎日=%0201%,毎週=%0102%,毎月=%0103%", AppHarness.Query("SELECT EditData FROM ListConfigItem WHERE DrawTypeID = 1 AND CustomDataName = 'bp_UserDefine200101000002'").Rows(0)(0))
         Assert.Equal(0L, AppHarness.Query("SELECT OutputKind FROM ListConfigItem WHERE DrawTypeID = 1 AND CustomDataName = 'bp_UserDefine200101000003'").Rows(0)(0))
