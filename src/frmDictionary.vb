@@ -253,7 +253,7 @@ Public Class frmDictionary
 
     ''' <summary>
     ''' 項目の桁数と入力条件のチェック（判断ツリーは対象外）。リスト項目は、区切り文字で区切った
-    ''' 各値が項目のリストにあること
+    ''' 各値が項目のリストにあること（単一選択の項目は値が1つ）
     ''' </summary>
     ''' <returns>エラーメッセージ。正しければ""</returns>
     Private Function checkItemValue(p_drItem As DataRow, p_strValue As String) As String
@@ -262,6 +262,9 @@ Public Class frmDictionary
             Dim lstValue As List(Of String) = clsSQLExec.Query.getItemListData(p_drItem("ShapeId").ToString, p_drItem("Id").ToString, False).Rows.Cast(Of DataRow).Select(Function(dr) dr("Value").ToString).ToList
             If p_strValue <> "" AndAlso Not Split(p_strValue, gSe("MultiDataDelimiter").ToString).All(Function(s) lstValue.Contains(s)) Then
                 Return p_drItem("DispName").ToString & "のリストに存在しないデータです。"
+            End If
+            If clsTableItem.isSingleSelectListInputType(strType) AndAlso Split(p_strValue, gSe("MultiDataDelimiter").ToString).Length > 1 Then
+                Return p_drItem("DispName").ToString & "は単一選択の項目です。"
             End If
             Return ""
         End If

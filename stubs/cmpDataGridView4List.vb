@@ -38,6 +38,9 @@ Namespace ProDMCommonAddin
             Dim dt As New DataTable
             Me.AutoGenerateColumns = False
             Me.DataSource = Nothing
+            ' back to the first column: Mono's grid takes its first shown column from the bar in OnResize
+            Me.HorizontalScrollBar.Value = 0
+            Me.OnResize(EventArgs.Empty)
             Me.Columns.Clear()
 
             For intCol As Integer = 0 To ColName.Length - 1

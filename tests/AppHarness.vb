@@ -17,7 +17,6 @@ Public Class AppHarness
     Private Shared pTimer As Timer
     Private Shared pDialogError As Exception
     Private Shared pHome As String
-    Private Shared pLogConfigured As Boolean
 
     ''' <summary>A fresh HOME-like config folder and a clean registry, then the start-up steps.</summary>
     Public Shared Sub StartFresh(Optional p_strProduct As String = "BPR")
@@ -50,6 +49,8 @@ Public Class AppHarness
         ControlInputLength = New ConfigSetting("ControlInputLength.xml", "")
         ControlImeMode = New ConfigSetting("ControlImeMode.xml", "")
         WatchDialogs()
+        RemoveHandler Application.ThreadException, AddressOf onThreadException
+        AddHandler Application.ThreadException, AddressOf onThreadException
         Try
             GetType(clsStartApp).GetMethod("copyConfigData", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
         Catch ex As TargetInvocationException
@@ -75,7 +76,7 @@ Public Class AppHarness
         End Try
     End Sub
 
-    ''' <summary>Closes every open form and the connection, then rethrows what a dialog action threw.</summary>
+    ''' <summary>Closes every open form and the connection, then rethrows what a dialog action or window message threw.</summary>
     Public Shared Sub Stop_()
         For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList
             objForm.Dispose()
@@ -90,8 +91,13 @@ Public Class AppHarness
         If pDialogError IsNot Nothing Then
             Dim ex As Exception = pDialogError
             pDialogError = Nothing
-            Throw New Exception("dialog action failed", ex)
+            Throw New Exception("dialog action or window message failed", ex)
         End If
+    End Sub
+
+    ''' <summary>Keeps what a window message threw (e.g. a paint; the program's own handler would end it) for Stop_.</summary>
+    Private Shared Sub onThreadException(sender As Object, e As Threading.ThreadExceptionEventArgs)
+        If pDialogError Is Nothing Then pDialogError = e.Exception
     End Sub
 
     ''' <summary>Runs p_action on the next shown form of type T (e.g. a dialog opened with ShowDialog),

@@ -121,7 +121,6 @@ Public Class DictionaryTests
     Public Sub DictionaryScreenFiltersEditsAndSavesAShape()
         AppHarness.StartFresh("BPR")
         AppHarness.ApplyFixtures()
-        AppHarness.Query("UPDATE GroupShapeList SET DictionaryFlag = 1 WHERE ShapeId = 1002")
         Dim frm As New frmDictionary
         frm.Show()
         Dim dgv As ProDMCommonAddin.cmpDataGridView4List = frm.dgvDictionary
@@ -144,11 +143,26 @@ Public Class DictionaryTests
         Assert.Equal({"1001|0|bp_DecTree200101000008|1-1-2", "1001|0|bp_DictionaryGroupID|G01", "1001|0|bp_DictionaryNumber|0001",
                       "1001|0|bp_UserDefine200101000001|鈴木", "1001|0|bp_UserDefine200101000002|毎日", "1001|0|bp_UserDefine200101000004|温度,異物",
                       "1001|1|bp_DictionaryNumber|0003"}, rowsOf(AppHarness.Query(SQL_DICTIONARY)))
+    End Sub
 
-        ' scrolled to the right, another shape is chosen
-        dgv.CurrentCell = dgv.Rows(0).Cells(dgv.Columns.Count - 1)
+    <Fact>
+    Public Sub DictionaryScreenChangesShapeWhileScrolledRight()
+        AppHarness.StartFresh("BPR")
+        AppHarness.Query("UPDATE GroupShapeList SET DictionaryFlag = 1 WHERE ShapeId = 1000")
+        Dim frm As New frmDictionary
+        frm.Show()
+        Dim dgv As ProDMCommonAddin.cmpDataGridView4List = frm.dgvDictionary
         frm.uctDictionaryShape.ddlValue.SelectedIndex = 1
-        Assert.Equal("判断", frm.uctDictionaryShape.ddlValue.Text)
+        Assert.Equal("作業", frm.uctDictionaryShape.ddlValue.Text)
+        frm.cmdDictionaryRowAdd.PerformClick()
+        dgv.CurrentCell = dgv.Rows(0).Cells(dgv.Columns.Count - 1)
+        dgv.Refresh()
+        Assert.NotEqual(0, dgv.HorizontalScrollingOffset)
+
+        frm.uctDictionaryShape.ddlValue.SelectedIndex = 0
+        dgv.Refresh()
+        Assert.Equal("図", frm.uctDictionaryShape.ddlValue.Text)
+        Assert.Equal(0, dgv.HorizontalScrollingOffset)
         Assert.Equal(0, dgv.Rows.Count)
     End Sub
 
@@ -165,7 +179,8 @@ Public Class DictionaryTests
                 ({"bp_DictionaryNumber", "", "辞書番号が未入力です"}),
                 ({"bp_DictionaryGroupID", New String("G"c, 21), "辞書グループIDの桁数が不正です"}),
                 ({"bp_UserDefine200101000009", "1.5", "数量の入力条件(数字、半角文字など)に合致していません"}),
-                ({"bp_UserDefine200101000004", "温度,騒音", "確認事項のリストに存在しないデータです。"})}
+                ({"bp_UserDefine200101000004", "温度,騒音", "確認事項のリストに存在しないデータです。"}),
+                ({"bp_UserDefine200101000002", "毎週,毎月", "頻度は単一選択の項目です。"})}
             Dim strOld As String = dgv.Rows(1).Cells(strCase(0)).Value.ToString
             dgv.Rows(1).Cells(strCase(0)).Value = strCase(1)
             frm.cmdOk.PerformClick()

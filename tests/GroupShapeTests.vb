@@ -84,9 +84,11 @@ Public Class GroupShapeTests
         Dim frm As frmGroupShapeList = ShowList()
         AppHarness.RightClick(frm.trvGroupItem, Node(frm, "2:17"))
         Dim strType As String = Nothing
+        Dim strMenu As String = Nothing
         AppHarness.OnDialog(Of frmGroupShapeItem)(
             Sub(f)
                 strType = f.uctItemType.ddlValue.Text
+                strMenu = String.Join(",", f.uctItemDataList.cmsDataList.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
                 f.uctItemName.txtValue.Text = "頻度2"
                 f.uctItemAttribute.optHide.Checked = True
                 f.uctInputLength.txtValue.Text = "4"
@@ -97,6 +99,7 @@ Public Class GroupShapeTests
         frm.tsmEditExtItem.PerformClick()
 
         Assert.Equal("拡張ラジオボタン", strType)
+        Assert.Equal("追加,削除,上へ,下へ,一括入力", strMenu)
         Assert.Equal("頻度2,Hide,4", AppHarness.Value("SELECT DispName || ',' || Attribute || ',' || Length FROM GroupItem WHERE ShapeId = 2 AND Id = 17"))
         Assert.Equal("頻度2,頻度2", AppHarness.Value("SELECT group_concat(DispName) FROM Item WHERE Id = 17 AND ShapeId IN (1001, 1002)"))
         Assert.Equal("毎週,毎月", AppHarness.Value("SELECT group_concat(Value) FROM (SELECT Value FROM GroupItemList WHERE ShapeId = 2 AND ItemId = 17 ORDER BY Id)"))
