@@ -260,10 +260,11 @@ Public Class frmDictionary
         Dim strType As String = p_drItem("Type").ToString
         If clsTableItem.isListDataInputType(strType, True) Then
             Dim lstValue As List(Of String) = clsSQLExec.Query.getItemListData(p_drItem("ShapeId").ToString, p_drItem("Id").ToString, False).Rows.Cast(Of DataRow).Select(Function(dr) dr("Value").ToString).ToList
-            If p_strValue <> "" AndAlso Not Split(p_strValue, gSe("MultiDataDelimiter").ToString).All(Function(s) lstValue.Contains(s)) Then
+            Dim strValues As String() = Split(p_strValue, gSe("MultiDataDelimiter").ToString)
+            If p_strValue <> "" AndAlso Not strValues.All(Function(s) lstValue.Contains(s)) Then
                 Return p_drItem("DispName").ToString & "のリストに存在しないデータです。"
             End If
-            If clsTableItem.isSingleSelectListInputType(strType) AndAlso Split(p_strValue, gSe("MultiDataDelimiter").ToString).Length > 1 Then
+            If clsTableItem.isSingleSelectListInputType(strType) AndAlso strValues.Length > 1 Then
                 Return p_drItem("DispName").ToString & "は単一選択の項目です。"
             End If
             Return ""
