@@ -363,6 +363,10 @@ Public Class clsExcelBook
                 End While
             Next
         Next
+        ' As in BookClose, a later Open must not find the released wrappers.
+        _excelRangeHash.Clear()
+        _excelCellsHash.Clear()
+        _excelSheetHash.Clear()
 
         '=============================================
         ' 変数の解放
@@ -550,6 +554,8 @@ Public Class clsExcelBook
         Dim wkrng As Object = zGetRange(p_str_sheetName, p_int_row, p_int_column)
         Dim rtnBool As Boolean = wkrng.mergecells
         zComObjectRelease(wkrng)
+        ' The released wrapper leaves the range cache, so the next access to the cell gets a new one.
+        _excelRangeHash.Remove(p_str_sheetName & "_" & CStr(p_int_row) & "_" & CStr(p_int_column))
 
         Return rtnBool
     End Function
@@ -631,7 +637,13 @@ Public Class clsExcelBook
         pool = (zGetRange(p_str_sheetname, p_int_rowFrom, p_int_columnFrom, p_int_rowTo, p_int_columnTo))
 
         If pool IsNot Nothing Then
-            wkArray = pool.Value
+            ' A one-cell range gives its value alone, not an array.
+            If p_int_rowFrom = p_int_rowTo AndAlso p_int_columnFrom = p_int_columnTo Then
+                wkArray = Array.CreateInstance(GetType(Object), {1, 1}, {1, 1})
+                wkArray(1, 1) = pool.Value
+            Else
+                wkArray = pool.Value
+            End If
         End If
 
         Return wkArray
@@ -861,12 +873,12 @@ Public Class clsExcelBook
         ' なし
         '===========================================================================================================
         Dim sheet As Object = zGetSheet(p_str_sheetName)
-        sheet.cells(1, 1).value = p_str_value
+        sheet.cells(p_int_row, p_int_column).value = p_str_value
 
         With sheet
-            Dim wkObj As Object = .cells(1, 1)
+            Dim wkObj As Object = .cells(p_int_row, p_int_column)
             zComObjectRelease(wkObj)
-            .cells(1, 1) = wkObj
+            wkObj = Nothing
         End With
 
     End Sub
@@ -898,7 +910,7 @@ Public Class clsExcelBook
 
         pool = (zGetRange(p_str_sheetname, p_int_rowFrom, p_int_columnFrom, p_int_rowFrom, p_int_columnTo))
 
-        For i = LBound(p_str_values) To UBound(p_str_values) - 1
+        For i = LBound(p_str_values) To UBound(p_str_values)
             If p_str_values(i) IsNot Nothing Then
                 If p_str_values(i).Length > _arrayMaxLength Then
                     hts.Add(i, p_str_values(i))
@@ -921,6 +933,8 @@ Public Class clsExcelBook
         End If
 
         zComObjectRelease(pool)
+        ' The released wrapper leaves the range cache, so a second call gets a new one.
+        _excelRangeHash.Remove(p_str_sheetname & "_" & CStr(p_int_rowFrom) & "_" & CStr(p_int_columnFrom) & "_" & CStr(p_int_rowFrom) & "_" & CStr(p_int_columnTo))
         Return rtn
 
     End Function
@@ -963,6 +977,7 @@ Public Class clsExcelBook
         End If
 
         zComObjectRelease(pool)
+        _excelRangeHash.Remove(p_str_sheetname & "_" & CStr(p_int_rowFrom) & "_" & CStr(p_int_columnFrom) & "_" & CStr(p_int_rowTo) & "_" & CStr(p_int_columnFrom))
         Return rtn
 
     End Function
@@ -1292,6 +1307,7 @@ Public Class clsExcelBook
         ws.copy()
 
         zComObjectRelease(ws)
+        _excelRangeHash.Remove(p_str_sheetName & "_" & CStr(p_int_Row) & "_" & CStr(p_int_startCol) & "_" & CStr(p_int_Row) & "_" & CStr(p_int_EndCol))
 
     End Sub
 
@@ -1331,6 +1347,7 @@ Public Class clsExcelBook
         pasteRange = dataRange.insert(shift:=xlDown)
 
         zComObjectRelease(dataRange)
+        _excelRangeHash.Remove(p_str_sheetName & "_" & CStr(p_int_start_Row) & "_" & CStr(p_int_start_Col) & "_" & CStr(p_int_End_Row) & "_" & CStr(p_int_End_Col))
         zComObjectRelease(pasteRange)
 
     End Sub
@@ -1414,7 +1431,9 @@ Public Class clsExcelBook
                 rtnArray.Add(wkSheet.Name.ToUpper, wkSheet.Name)
             End If
 
-            zComObjectRelease(wkSheet)
+            ' One release for the reference this loop took: a sheet cached by zGetSheet is the
+            ' same wrapper and stays usable.
+            If IsComObject(wkSheet) Then ReleaseComObject(wkSheet)
 
         Next
 
@@ -1592,7 +1611,7 @@ Public Class clsExcelBook
         Dim sourceSheet As Object
         Dim targetSheet As Object
         Dim oldSheet As Object
-        Dim blOldSheetVisible As Boolean
+        Dim blOldSheetVisible As Boolean = True
 
         'コピー元シート取得
         sourceSheet = zGetSheet(p_str_sourceSheetName)
@@ -1603,7 +1622,7 @@ Public Class clsExcelBook
         position = zGetSheet(p_str_after)
         sourceSheetInteger = CInt(position.index)
 
-        Dim sh = CBool(sourceSheet.visible)
+        Dim sh = sourceSheet.visible
         ' The source is made visible before copying so that its copy is visible. The loop below
         ' then locates the copy as the first visible sheet after the anchor.
         sourceSheet.visible = True
@@ -1625,10 +1644,15 @@ Public Class clsExcelBook
         oldSheet = zGetSheet(p_str_sheetName)
         If oldSheet IsNot Nothing Then
             blOldSheetVisible = CBool(oldSheet.visible)
-            ' The sheet is removed from the cache as well, so zGetSheet does not return the
-            ' deleted wrapper. With DisplayAlerts on, Excel asks the user to confirm the delete.
+            ' The sheet, its cells and ranges are removed from the caches as well, so no later
+            ' call gets a wrapper of the deleted sheet. With DisplayAlerts on, Excel asks the
+            ' user to confirm the delete.
             oldSheet.delete
             _excelSheetHash.Remove(p_str_sheetName)
+            _excelCellsHash.Remove(p_str_sheetName)
+            For Each strKey As String In _excelRangeHash.Keys.Cast(Of String).Where(Function(k) k.StartsWith(p_str_sheetName & "_")).ToList
+                _excelRangeHash.Remove(strKey)
+            Next
             oldSheet = Nothing
         End If
 

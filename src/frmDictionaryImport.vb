@@ -112,6 +112,9 @@ Public Class frmDictionaryImport
                     clsCommon.MsgBoxCmn(clsCommon.emMesKind.Warn, "取込処理に必要なシートが存在しません。", Nothing)
                     Return False
                 End If
+            Else
+                ' Open has already said why Excel could not start.
+                Return False
             End If
             Dim MaxRow As Integer = clsbook.GetLastCellRow("DicConfigItem")
             ConfigItemData = clsbook.GetRangeDataTable("DicConfigItem", _

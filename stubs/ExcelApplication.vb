@@ -198,7 +198,7 @@ Namespace ExcelStandIn
         ''' <summary>シート全体のセル（A1起点）</summary>
         Public ReadOnly Property Cells As Range
             Get
-                Return New Range(Me, 1, 1, XLHelper.MaxRowNumber, XLHelper.MaxColumnNumber, True)
+                Return New Range(Me, 1, 1, XLHelper.MaxRowNumber, XLHelper.MaxColumnNumber)
             End Get
         End Property
 
@@ -207,7 +207,7 @@ Namespace ExcelStandIn
         ''' </summary>
         Public Function Range(p_objCell1 As Range, p_objCell2 As Range) As Range
             Return New Range(Me, Math.Min(p_objCell1.RowFrom, p_objCell2.RowFrom), Math.Min(p_objCell1.ColumnFrom, p_objCell2.ColumnFrom),
-                             Math.Max(p_objCell1.RowTo, p_objCell2.RowTo), Math.Max(p_objCell1.ColumnTo, p_objCell2.ColumnTo), True)
+                             Math.Max(p_objCell1.RowTo, p_objCell2.RowTo), Math.Max(p_objCell1.ColumnTo, p_objCell2.ColumnTo))
         End Function
 
         ''' <summary>
@@ -216,7 +216,7 @@ Namespace ExcelStandIn
         Public Function Columns(p_strColumns As String) As Range
             Dim strColumns() As String = p_strColumns.Split(":"c)
             Return New Range(Me, 1, XLHelper.GetColumnNumberFromLetter(strColumns(0)), XLHelper.MaxRowNumber,
-                             XLHelper.GetColumnNumberFromLetter(strColumns(strColumns.Length - 1)), True)
+                             XLHelper.GetColumnNumberFromLetter(strColumns(strColumns.Length - 1)))
         End Function
 
         ''' <summary>
@@ -257,16 +257,13 @@ Namespace ExcelStandIn
         Friend ReadOnly ColumnFrom As Integer
         Friend ReadOnly RowTo As Integer
         Friend ReadOnly ColumnTo As Integer
-        ''' <summary>角のセルから作った範囲。Valueは1セルでも2次元配列になる</summary>
-        Private ReadOnly pBlock As Boolean
 
-        Friend Sub New(p_objSheet As Worksheet, p_intRowFrom As Integer, p_intColumnFrom As Integer, p_intRowTo As Integer, p_intColumnTo As Integer, p_blBlock As Boolean)
+        Friend Sub New(p_objSheet As Worksheet, p_intRowFrom As Integer, p_intColumnFrom As Integer, p_intRowTo As Integer, p_intColumnTo As Integer)
             Sheet = p_objSheet
             RowFrom = p_intRowFrom
             ColumnFrom = p_intColumnFrom
             RowTo = p_intRowTo
             ColumnTo = p_intColumnTo
-            pBlock = p_blBlock
         End Sub
 
         ''' <summary>
@@ -274,7 +271,7 @@ Namespace ExcelStandIn
         ''' </summary>
         Default Public ReadOnly Property Item(p_intRow As Integer, p_intColumn As Integer) As Range
             Get
-                Return New Range(Sheet, RowFrom + p_intRow - 1, ColumnFrom + p_intColumn - 1, RowFrom + p_intRow - 1, ColumnFrom + p_intColumn - 1, False)
+                Return New Range(Sheet, RowFrom + p_intRow - 1, ColumnFrom + p_intColumn - 1, RowFrom + p_intRow - 1, ColumnFrom + p_intColumn - 1)
             End Get
         End Property
 
@@ -289,12 +286,12 @@ Namespace ExcelStandIn
         End Property
 
         ''' <summary>
-        ''' 値。1セルはその値（空はNothing）、ブロックは1から始まる2次元配列。
+        ''' 値。1セルはその値（空はNothing）、2セル以上のブロックは1から始まる2次元配列。
         ''' 設定は1つの値を全セルへ、1次元配列は各行の列順に。""とNothingはセルを空にする
         ''' </summary>
         Public Property Value As Object
             Get
-                If Not pBlock Then
+                If RowFrom = RowTo AndAlso ColumnFrom = ColumnTo Then
                     Return getCellValue(RowFrom, ColumnFrom)
                 End If
                 Dim objValues As Array = Array.CreateInstance(GetType(Object), {RowTo - RowFrom + 1, ColumnTo - ColumnFrom + 1}, {1, 1})
@@ -382,7 +379,7 @@ Namespace ExcelStandIn
             Dim objColumn As IXLColumn = Sheet.Sheet.LastColumnUsed(XLCellsUsedOptions.Contents)
             Dim intRow As Integer = If(objRow Is Nothing, 1, objRow.RowNumber)
             Dim intColumn As Integer = If(objColumn Is Nothing, 1, objColumn.ColumnNumber)
-            Return New Range(Sheet, intRow, intColumn, intRow, intColumn, False)
+            Return New Range(Sheet, intRow, intColumn, intRow, intColumn)
         End Function
 
         ''' <summary>

@@ -64,6 +64,25 @@ Public Class DictionaryTests
     End Sub
 
     <Fact>
+    Public Sub ImportReadsAShapeSheetOfOneCell()
+        AppHarness.StartFresh("BPR")
+        AppHarness.ApplyFixtures()
+        export()
+        ' the shape keeps its first item (the dictionary group ID) and its first row
+        Using wb As New XLWorkbook(pFile)
+            For Each objRow As IXLRow In wb.Worksheet("DicConfigItem").RowsUsed().Where(Function(r) r.Cell(2).GetString = "作業").Skip(1).Reverse.ToList
+                objRow.Delete()
+            Next
+            wb.Worksheet("作業").Rows(3, wb.Worksheet("作業").LastRowUsed.RowNumber).Delete()
+            wb.Save()
+        End Using
+
+        importForm(pFile).cmdOk.PerformClick()
+        Assert.Contains("辞書データファイルの取込が終了しました。", AppHarness.Messages)
+        Assert.Equal("1001|0|bp_DictionaryGroupID|G01", String.Join(";", rowsOf(AppHarness.Query(SQL_DICTIONARY)).Where(Function(s) s.StartsWith("1001|"))))
+    End Sub
+
+    <Fact>
     Public Sub ExportRefusesMissingInputAndOverwritesOnlyAfterConfirmation()
         AppHarness.StartFresh("BPR")
         Dim frm As New frmDictionaryExport
