@@ -194,9 +194,9 @@ Public Class frmSetReplaceValue
         dt = clsSQLExec.Query.getGroupItem(hashParam)
 
         If paraCustomDataName <> "" Then
-            ' m_dtGroupItem is filled only when paraCustomDataName is set. Quotes are doubled for
-            ' the Select filter.
-            m_dtGroupItem = dt.Select("CustomDataName = '" & Replace(paraCustomDataName, "'", "''") & "' ").CopyToDataTable
+            ' m_dtGroupItem is filled only when paraCustomDataName is set, and is empty when no
+            ' group item has that name. Quotes are doubled for the filter.
+            m_dtGroupItem = New DataView(dt, "CustomDataName = '" & Replace(paraCustomDataName, "'", "''") & "' ", "", DataViewRowState.CurrentRows).ToTable
         End If
 
 
@@ -213,7 +213,7 @@ Public Class frmSetReplaceValue
         hashParam = New Hashtable
 
         lngItemId = 0
-        If m_dtVariousSetting.Rows.Count > 0 Then
+        If m_dtVariousSetting.Rows.Count > 0 AndAlso m_dtGroupItem IsNot Nothing AndAlso m_dtGroupItem.Rows.Count > 0 Then
             hashParam.Clear()
             hashParam.Item("ShapeId") = paraGroupID
             ' The item list is loaded for the first matching group item only.
@@ -233,9 +233,9 @@ Public Class frmSetReplaceValue
         Dim objColumn As DataGridViewColumn
 
         objComboColumn = New DataGridViewComboBoxColumn
-        ' Only settings whose SubCode starts with paraVarious are offered. Single quotes are
-        ' doubled so the value stays one literal in the filter expression.
-        dt = m_dtVariousSetting.Select("SubCode Like '" & Replace(paraVarious, "'", "''") & "%'").CopyToDataTable()
+        ' Only settings whose SubCode starts with paraVarious are offered, none when no SubCode
+        ' does. Single quotes are doubled so the value stays one literal in the filter expression.
+        dt = New DataView(m_dtVariousSetting, "SubCode Like '" & Replace(paraVarious, "'", "''") & "%'", "", DataViewRowState.CurrentRows).ToTable()
 
         objDataGridView = dgvRelpaceValueList
         objColumn = dgvRelpaceValueList.Columns("ReplaceVariable")
@@ -318,10 +318,10 @@ Public Class frmSetReplaceValue
 
         objDataGrid = CType(sender, DataGridView)
         With objDataGrid
-            ' Column indexes shift as the two combo columns are inserted, so this fixed index 2
-            ' depends on the insert order in SetInitGrid. Committing at once pushes a combo pick
-            ' into the DataTable before the cell loses focus.
-            If dgvRelpaceValueList.CurrentCellAddress.X = 2 AndAlso dgvRelpaceValueList.IsCurrentCellDirty Then
+            ' Column indexes shift as the two combo columns are inserted, so this fixed index 3 (the
+            ' variable combo) depends on the insert order in SetInitGrid. Committing at once pushes
+            ' a combo pick into the DataTable before the cell loses focus.
+            If dgvRelpaceValueList.CurrentCellAddress.X = 3 AndAlso dgvRelpaceValueList.IsCurrentCellDirty Then
                 '変更をコミットする
                 dgvRelpaceValueList.CommitEdit(DataGridViewDataErrorContexts.Commit)
             End If

@@ -249,4 +249,17 @@ Public Class ReportTests
         Assert.Equal("毎日=%0101%,毎週=%0101%", frm.paraReplaceValue)
         Assert.Equal(DialogResult.OK, frm.DialogResult)
     End Sub
+
+    <Fact>
+    Public Sub ReplaceValueOpensWithNothingToChoose()
+        AppHarness.StartFresh("BPR")
+        ' no item name, an item name no group item has (OK stays off), no setting under the prefix
+        For Each strCase As String In {"|01|False", "none|01|False", "bp_UserDefine200101000002|99|True"}
+            Dim strPara() As String = strCase.Split("|"c)
+            Dim frm As New frmSetReplaceValue With {.paraGroupID = "2", .paraCustomDataName = strPara(0), .paraVarious = strPara(1), .paraReplaceValue = ""}
+            frm.Show()
+            Assert.Equal(CBool(strPara(2)), frm.cmdOK.Enabled)
+            frm.Close()
+        Next
+    End Sub
 End Class
