@@ -157,10 +157,9 @@ Public Class frmShapeList
                 Dim drGroupShapeList() As DataRow = dtGroupShapeList.Select("GroupId = " & drGroupShape.Item("Id"))
 
                 '図形/グループ配下にない場合
-                If Not drGroupShapeList.Count > 1 Then Continue For
+                If Not drGroupShapeList.Count > 0 Then Continue For
 
-                ' Only groups with two or more shape rows reach here. A group with exactly one
-                ' shape is skipped like an empty one.
+                ' Only groups with at least one shape row reach here.
                 Dim nodeGroupShape As TreeNode = New TreeNode(drGroupShape("Name"))
                 Dim nodeShape As TreeNode
                 Dim nodeItem As TreeNode

@@ -28,9 +28,10 @@ Public Class ShapeListTests
         AppHarness.OnDialog(Of frmShapeList)(
             Sub(f)
                 f.trvShapeItem.ExpandAll()
-                Dim objShape As TreeNode = f.trvShapeItem.Nodes(0).Nodes(0)
+                ' a group with one shape is shown too
+                Dim objShape As TreeNode = f.trvShapeItem.Nodes(1).Nodes(0)
                 lstSeen.Add(f.Text & "|" & String.Join(",", f.trvShapeItem.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)) & "|" &
-                            String.Join(",", f.trvShapeItem.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
+                            f.trvShapeItem.Nodes(0).Nodes(0).Text & "|" & String.Join(",", f.trvShapeItem.Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
                 lstSeen.Add(String.Join(",", objShape.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
                 lstSeen.Add(String.Join(",", objShape.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
                 lstSeen.Add(String.Join(",", objShape.Nodes(1).Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
@@ -39,7 +40,7 @@ Public Class ShapeListTests
                 f.cmdClose.PerformClick()
             End Sub)
         frmMenu.cmdShapeList.PerformClick()
-        Assert.Equal({"図形別項目一覧|業務|作業,判断", "基本,拡張項目", "図形番号,辞書番号,辞書グループID,内容,区分,工程情報",
+        Assert.Equal({"図形別項目一覧|図,業務|図|作業,判断", "基本,拡張項目", "図形番号,辞書番号,辞書グループID,内容,区分,工程情報",
                       "リスク評価,評価点,重要度判定", "-,cmsTabAndExtClass:編集,cmsTabAndExtClass:編集,cmsItem:編集"}, lstSeen)
         Assert.True(frmMenu.Visible)
     End Sub
