@@ -49,6 +49,7 @@ Public Class clsDistFile
 
 
         gLogger.WriteInfo4EndMethod()
+        Return True
     End Function
 
 #Region "配布ファイル内構造用情報"
@@ -164,12 +165,14 @@ Public Class clsDistFile
                 l_sZipCtrl.Compress()
             Catch ex As Exception
                 MsgBoxCmn(emMesKind.Err, "配布ファイル作成時にエラーが発生しました。" & vbCrLf & "作成先のフォルダに対して書き込み権限を持っているか確認してください。")
+                Return False
             End Try
 
             ' 配布ファイルを作成するとともに、インポート時の取り回し欠損に対する保険として、history内部にも保存
             System.IO.File.Copy(p_strSavePath, l_strHistoryPath)
         Catch lex As System.IO.PathTooLongException
             MsgBoxCmn(emMesKind.Err, "指定されたファイル名ではパスが長すぎるため処理ができません。" & vbCrLf & "より階層の浅い別フォルダへの出力をお試しください。")
+            Return False
         End Try
 
         Dim l_blnRet As Boolean = True
@@ -292,6 +295,7 @@ Public Class clsDistFile
             '読み込み可能なコレクションファイル
             Dim l_strTempPath As String
             Dim l_strColumn As String
+            l_columnsOfEcf = Nothing
             ' Count must parse as an integer or CType throws. Subjects are the numbered keys 0 to
             ' Count-1 under Subjects, and each names a section holding Path.
             For l_intSubjectCount As Integer = 0 To CType(getPrivateProfile(ecf.IGRAFX_ECF_SUBJECT, ecf.IGRAFX_ECF_SUBJECT_COUNT, vbNullChar, l_strCollectionPath), Integer) - 1
@@ -410,8 +414,7 @@ Public Class clsDistFile
             'ファイル名が被らないよう注意して、コレクションを生成
             l_strDestFile = Path.Combine(l_strCollectionDir, l_strcollectionFile.Substring((l_strcollectionFile.LastIndexOf("\")) + 1))
             ' Overwrite is on, so two collection rows with the same file name in different folders
-            ' leave one Gallery copy. Their subjects still count against each other in the name
-            ' check below.
+            ' leave one Gallery copy.
             File.Copy(l_strcollectionFile, l_strDestFile, True)
             '読み取り専用解除
             Dim l_fa As FileAttributes = File.GetAttributes(l_strDestFile)
@@ -426,6 +429,7 @@ Public Class clsDistFile
 
 #Region "コレクション内で使用されているサブジェクトファイルの確認"
             Dim l_strSubjectPath As String
+            l_columnsOfEcf = Nothing
 
             'ECFファイルの解析
             For l_intSubjectCount = 0 To CType(getPrivateProfile(ecf.IGRAFX_ECF_SUBJECT, ecf.IGRAFX_ECF_SUBJECT_COUNT, vbNullChar, l_strDestFile), Integer) - 1
@@ -441,7 +445,7 @@ Public Class clsDistFile
                 '同じ名称のサブジェクトの重複確認
                 For l_intIndex As Integer = LBound(l_columnsOfEcf) To UBound(l_columnsOfEcf)
                     ' The new slot from ReDim Preserve is still Nothing, so the name is compared
-                    ' only with names already stored. The array is not reset between rows.
+                    ' only with names already stored. The array starts empty for each row.
                     If Not IsNothing(l_columnsOfEcf(l_intIndex)) Then
                         If l_strColumn.Equals(l_columnsOfEcf(l_intIndex)) Then
                             MsgBoxCmn(emMesKind.Warn, "配布ファイルに指定されたコレクションが同じ名称のサブジェクト（" & l_strColumn & "）を保持しています。" & vbCrLf & "重複したサブジェクト名を削除して、再度操作を実行してください。")
@@ -548,8 +552,8 @@ Public Class clsDistFile
                               ByVal p_str_FileName As String) As String
         gLogger.WriteInfo4StartMethod()
 
-        ' Values longer than the 128-character buffer come back truncated by the API.
-        Dim ls_Param As New StringBuilder(128)
+        ' Values longer than the 1024-character buffer come back truncated by the API.
+        Dim ls_Param As New StringBuilder(1024)
         Dim lret_Value As String = String.Empty
 
         ' パラメータをWin32 APIに渡して処理

@@ -87,8 +87,9 @@ Public Class clsDistributionInfo
             tmp_dt_date = New Date(CInt(tmp_str_target.Substring(0, 4)), CInt(tmp_str_target.Substring(4, 2)), CInt(tmp_str_target.Substring(6, 2)), CInt(tmp_str_target.Substring(8, 2)), CInt(tmp_str_target.Substring(10, 2)), CInt(tmp_str_target.Substring(12, 2)))
             tmp_str_showDate = tmp_dt_date.ToString("yyyy/MM/dd HH:mm:ss")
         ElseIf tmp_str_target.Length = 12 Or tmp_str_target.Length = 11 Then
-            ' Here the first two digits are a year offset by 1988, e.g. "270302102030" gives
-            ' 2015/03/02 10:20:30.
+            ' Here the digits before the last ten are a year offset by 1988, e.g. "270302102030"
+            ' gives 2015/03/02 10:20:30 and "90302102030" (a one-digit year) 1997/03/02 10:20:30.
+            tmp_str_target = tmp_str_target.PadLeft(12, "0"c)
             tmp_dt_date = New Date(CInt(tmp_str_target.Substring(0, 2)) + 1988, CInt(tmp_str_target.Substring(2, 2)), CInt(tmp_str_target.Substring(4, 2)), CInt(tmp_str_target.Substring(6, 2)), CInt(tmp_str_target.Substring(8, 2)), CInt(tmp_str_target.Substring(10, 2)))
             tmp_str_showDate = tmp_dt_date.ToString("yyyy/MM/dd HH:mm:ss")
         End If

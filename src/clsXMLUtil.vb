@@ -123,6 +123,8 @@ Public Class clsXMLUtil
 
         'XMLファイル取得
         Dim XMLDoc As System.Xml.XmlDocument = clsXMLUtil.GetXmlDocument(p_strXMLFilePath)
+        ' GetXmlDocument has already shown why the file could not be read.
+        If XMLDoc Is Nothing Then Return
         'タグの値リスト取得
         Dim AdminKitSettingsNodes As System.Xml.XmlNodeList = XMLDoc.GetElementsByTagName(p_strTagName)
 

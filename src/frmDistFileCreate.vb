@@ -79,10 +79,10 @@ Public Class frmDistFileCreate
     Private Sub CmdSavePathRef_Click(sender As Object, e As EventArgs) Handles cmdSavePathRef.Click
         gLogger.WriteInfo4StartMethod()
 
-        '既定値として表示するフォルダ・ファイルの設定
-        SetFileDialogDefault(digSavePath, txtSavePath.Text)
-
         Try
+            '既定値として表示するフォルダ・ファイルの設定
+            SetFileDialogDefault(digSavePath, txtSavePath.Text)
+
             digSavePath.Filter = "配布ファイル(*.igb)|*.igb"
 
             Dim dr As System.Windows.Forms.DialogResult

@@ -33,6 +33,7 @@ Public Class frmDistFileImport
 
 		Finally
 			Me.Enabled = True
+			l_ofd_openDistFile.Dispose()
 		End Try
 
 		gLogger.WriteInfo4EndMethod()
@@ -333,6 +334,7 @@ Public Class frmDistFileImport
 
 				If l_fbd_selectdir.ShowDialog(Me) <> DialogResult.OK Then
 					GetFoluderPath = False
+					l_fbd_selectdir.Dispose()
 					Exit Function
 				End If
 
@@ -342,6 +344,7 @@ Public Class frmDistFileImport
 				If IO.Directory.Exists(IO.Path.Combine(.SelectedPath, "Gallery")) Or IO.Directory.Exists(IO.Path.Combine(.SelectedPath, "Template")) Then
 					If MsgBox("指定されたフォルダに同盟フォルダ（Gallery、Template）が存在しているため" & vbNewLine & "保存できません。別の保存先フォルダを指定してください。", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
 						GetFoluderPath = False
+						l_fbd_selectdir.Dispose()
 						Exit Function
 					End If
 				Else
@@ -351,6 +354,7 @@ Public Class frmDistFileImport
 				End If
 			End While
 		End With
+		l_fbd_selectdir.Dispose()
 
 		GetFoluderPath = True
 		gLogger.WriteInfo4EndMethod()

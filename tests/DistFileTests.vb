@@ -167,6 +167,14 @@ Public Class DistFileTests
         frm.cmdLoadDefault.PerformClick()
         Assert.Equal({"default", "5.0.0", "BPR 5.0.0", "ProDM"}, {frm.txtDistributionFilePath.Text, frm.txtVersion.Text, frm.txtProductVersion.Text, frm.txtCreator.Text})
         frm.Close()
+        ' a package picked with the browse button, its creation date with a one-digit era year
+        clsXMLUtil.editFileElementValue(Path.Combine(gSe.AdminKitConfigFolder, "distributionInfo.xml"), "createdate", "H9.03.02 10:20:30")
+        frm = New frmDistFileImport
+        frm.Show()
+        AppHarness.PickFile(makePackage("5.0.0", "BPR@5.0.0"))
+        frm.cmdDistributionFilePath.PerformClick()
+        Assert.Equal("1997/03/02 10:20:30", frm.txtCreateDate.Text)
+        frm.Close()
 
         AppHarness.Query("UPDATE GroupShape SET Name = 'mine' WHERE Id = 2")
         For Each kv In {New KeyValuePair(Of String, String)(makePackage("5.0.0", "HACCP@5.0.0"), "指定された配布ファイルは別製品用の為、取込出来ません。"),
