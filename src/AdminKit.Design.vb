@@ -1,7 +1,6 @@
 ''' <summary>
-''' Every override below reads InnerException, so only an instance built with the inner-exception
-''' constructor can have its Message, Source, StackTrace or ToString read; with the other two
-''' constructors InnerException is Nothing.
+''' Every override below reports the wrapped exception when there is one; an instance built with
+''' one of the other two constructors reports its own.
 ''' </summary>
 Public Class clsUnExpectedException
     Inherits Exception
@@ -13,33 +12,36 @@ Public Class clsUnExpectedException
         MyBase.New(message)
     End Sub
     ''' <summary>
-    ''' Use this constructor when the exception is to be shown or logged, since the overrides report
-    ''' the wrapped exception's text and trace in place of this one's.
+    ''' The overrides report the wrapped exception's text and trace in place of this one's.
     ''' </summary>
     Sub New(message As String, inner As Exception)
         MyBase.New(message, inner)
     End Sub
     Public Overrides ReadOnly Property Message As String
         Get
+            If MyBase.InnerException Is Nothing Then Return MyBase.Message
             Return MyBase.InnerException.Message
         End Get
     End Property
     Public Overrides Property Source As String
         Get
+            If MyBase.InnerException Is Nothing Then Return MyBase.Source
             Return MyBase.InnerException.Source
         End Get
         Set(value As String)
-            MyBase.InnerException.Source = value
+            If MyBase.InnerException Is Nothing Then MyBase.Source = value Else MyBase.InnerException.Source = value
         End Set
     End Property
 
     Public Overrides ReadOnly Property StackTrace As String
         Get
+            If MyBase.InnerException Is Nothing Then Return MyBase.StackTrace
             Return MyBase.InnerException.StackTrace
         End Get
     End Property
 
     Public Overrides Function ToString() As String
+        If MyBase.InnerException Is Nothing Then Return MyBase.ToString()
         Return MyBase.InnerException.ToString()
     End Function
 

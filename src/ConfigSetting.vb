@@ -283,9 +283,10 @@ Public Class ConfigSetting
             Else
                 val = drs(0)("Value")
                 ' The Type column holds a type name as written by the setter, e.g.
-                ' "System.String". It decides how the text in Value is converted.
+                ' "System.String". It decides how the text in Value is converted; Color and Size
+                ' are compared by name, since Type.GetType finds no System.Drawing type by it.
                 tp = Type.GetType(drs(0)("Type"))
-                tStr = tp.ToString
+                tStr = drs(0)("Type")
                 ' Short settings also come back as Integer.
                 If tStr = GetType(Integer).ToString OrElse tStr = GetType(Short).ToString Then
                     Return CInt(val)
@@ -391,18 +392,18 @@ Public Class ConfigSetting
                 Dim attr As FileAttributes = File.GetAttributes(Me.pXmlPath)
                 attr = attr And Not FileAttributes.ReadOnly
                 File.SetAttributes(Me.pXmlPath, attr)
-                Dim sw As StreamWriter = New StreamWriter(Me.pXmlPath, False, Encoding.GetEncoding(XML_SAVE_CHARACTOR_ENCODING))
-                Me.pSettings.WriteXml(sw, XmlWriteMode.IgnoreSchema)
-                sw.Close()
-                sw = Nothing
+                Using sw As StreamWriter = New StreamWriter(Me.pXmlPath, False, Encoding.GetEncoding(XML_SAVE_CHARACTOR_ENCODING))
+                    Me.pSettings.WriteXml(sw, XmlWriteMode.IgnoreSchema)
+                    sw.Close()
+                End Using
             Catch ex As Exception
                 ' On any failure, wait one second and write once more without touching attributes;
                 ' a second failure goes to the caller.
                 System.Threading.Thread.Sleep(1000)
-                Dim sw As StreamWriter = New StreamWriter(Me.pXmlPath, False, Encoding.GetEncoding(XML_SAVE_CHARACTOR_ENCODING))
-                Me.pSettings.WriteXml(sw, XmlWriteMode.IgnoreSchema)
-                sw.Close()
-                sw = Nothing
+                Using sw As StreamWriter = New StreamWriter(Me.pXmlPath, False, Encoding.GetEncoding(XML_SAVE_CHARACTOR_ENCODING))
+                    Me.pSettings.WriteXml(sw, XmlWriteMode.IgnoreSchema)
+                    sw.Close()
+                End Using
             End Try
         End If
     End Sub

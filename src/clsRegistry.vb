@@ -119,6 +119,7 @@ Public Class clsRegistry
 
         If objValues IsNot Nothing Then
             rtnVal = CStr(objValues.GetValue(p_strKey))
+            objValues.Close()
         Else
             rtnVal = p_strDefault
         End If

@@ -376,6 +376,7 @@ Public Class clsSQLExec
             Dim sqlCommand As clsDataCommand = getSqlCommand()
             sqlCommand.Fill(My.Resources.GetDrawTypeID, p_htParam)
 
+            gLogger.WriteInfo4EndMethod()
             Return sqlCommand.Table
         End Function
 

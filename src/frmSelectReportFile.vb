@@ -76,6 +76,7 @@ Public Class frmSelectReportFile
             ' so that Me.Close below runs on a visible form.
             Me.Visible = False
             w_frmReport.ShowDialog()
+            w_frmReport.Dispose()
             Me.Visible = True
         Else
             ' Any ExecMode other than OutputSetting opens the template file itself.
@@ -127,6 +128,7 @@ Public Class frmSelectReportFile
         Finally
             ' Every Exit Try above comes here, so the form is always enabled again.
             Me.Enabled = True
+            w_fd.Dispose()
         End Try
 
         gLogger.WriteInfo4EndMethod()

@@ -105,4 +105,18 @@ Public Class StartTests
         GetType(clsStartApp).GetMethod("Application_ApplicationExit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {Nothing, EventArgs.Empty})
         Assert.False(ProDMCommonAddin.clsRegistry.DistributeInfo.isTestMode("BPR"))
     End Sub
+
+    <Fact>
+    Public Sub SettingsOfColorAndSizeAreRead()
+        Dim strFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Resources", "Xml", "Settings_Drawing.xml")
+        File.WriteAllText(strFile, "<Settings><Setting><Name>Back</Name><Value>255,0,0</Value><Type>System.Drawing.Color</Type></Setting>" &
+                                   "<Setting><Name>Area</Name><Value>3,4</Value><Type>System.Drawing.Size</Type></Setting></Settings>")
+        Try
+            Dim objSettings As New ConfigSetting("Settings_Drawing.xml")
+            Assert.Equal(Color.FromArgb(255, 0, 0), objSettings("Back"))
+            Assert.Equal(New Size(3, 4), objSettings("Area"))
+        Finally
+            File.Delete(strFile)
+        End Try
+    End Sub
 End Class
