@@ -253,8 +253,7 @@ Public Class ConfigSetting
         Me.pSettingFName = iSettingFName
         ' The file is looked up under Resources\Xml beside the executable. Reload throws if it is
         ' missing or unreadable, so construction fails too.
-        Dim pXmlFile As String = My.Application.Info.DirectoryPath.ToString & "\Resources\Xml\" & pSettingFName
-        Me.pXmlPath = pXmlFile
+        Me.pXmlPath = My.Application.Info.DirectoryPath & "\Resources\Xml\" & pSettingFName
         Me.Reload()
     End Sub
 
@@ -414,20 +413,20 @@ Public Class ConfigSetting
     ''' </summary>
     Private Function replaceSettingItem(ByVal p_strValue As String)
         Dim tmp_str_searchKey As String
-        Dim tmp_str_replaceStirng As String = p_strValue
+        Dim tmp_str_replaceString As String = p_strValue
         For Each drData As DataRow In pSetting.Rows
             tmp_str_searchKey = "[" & drData("Name") & "]"
-            If tmp_str_replaceStirng.IndexOf(tmp_str_searchKey) >= 0 Then
+            If tmp_str_replaceString.IndexOf(tmp_str_searchKey) >= 0 Then
                 ' Me.Item expands the referenced value as well, so settings that refer to each
                 ' other in a cycle never finish expanding.
-                tmp_str_replaceStirng = Replace(tmp_str_replaceStirng, tmp_str_searchKey, Me.Item(drData("Name")))
+                tmp_str_replaceString = Replace(tmp_str_replaceString, tmp_str_searchKey, Me.Item(drData("Name")))
             End If
         Next
-        tmp_str_replaceStirng = Replace(tmp_str_replaceStirng, "%appdata%", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
+        tmp_str_replaceString = Replace(tmp_str_replaceString, "%appdata%", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
         ' %exepath% is the full path of the executable file and %exeDir% is its folder.
-        tmp_str_replaceStirng = Replace(tmp_str_replaceStirng, "%exepath%", Application.ExecutablePath)
-        tmp_str_replaceStirng = Replace(tmp_str_replaceStirng, "%exeDir%", Application.StartupPath)
-        Return tmp_str_replaceStirng
+        tmp_str_replaceString = Replace(tmp_str_replaceString, "%exepath%", Application.ExecutablePath)
+        tmp_str_replaceString = Replace(tmp_str_replaceString, "%exeDir%", Application.StartupPath)
+        Return tmp_str_replaceString
     End Function
 
 #End Region

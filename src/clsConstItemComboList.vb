@@ -6,7 +6,7 @@ Partial Public Class clsConst
         ''' <summary>半角英数(TYPE_ALPHANUMERIC)</summary>
         Public Const ConSt_ItemCombo_AlphaNumericCode As Integer = 3
         ''' <summary>半角英数記号(TYPE_ALPHANUM_MARK)</summary>
-        Public Const ConSt_ItemCombo_NumericCode As Integer = 5
+        Public Const ConSt_ItemCombo_AlphaNumericMarkCode As Integer = 5
         ''' <summary>小数(TYPE_DECIMAL)</summary>
         Public Const ConSt_ItemCombo_DecimalCode As Integer = 4
         ''' <summary>数字(TYPE_NUMERIC)</summary>

@@ -5,17 +5,17 @@ Imports System.Data.Common
 ''' instances created from it share that connection and transaction.
 ''' </summary>
 Public Class clsDataAccess
-    Public LoggerProvIDer As clsLogger = Nothing
+    Public LoggerProvider As clsLogger = Nothing
     Public ConnectionString As String = ""
     Private pDBFactory As DbProviderFactory
     Private pConnection As DbConnection
     Private pTransaction As DbTransaction
     ''' <summary>
-    ''' iProvIDerName is the invariant name passed to DbProviderFactories.GetFactory; the connection
+    ''' iProviderName is the invariant name passed to DbProviderFactories.GetFactory; the connection
     ''' is created here but not opened.
     ''' </summary>
-    Public Sub New(iProvIDerName As String)
-        pDBFactory = DbProviderFactories.GetFactory(iProvIDerName)
+    Public Sub New(iProviderName As String)
+        pDBFactory = DbProviderFactories.GetFactory(iProviderName)
         pConnection = pDBFactory.CreateConnection
     End Sub
     Public Sub Dispose()
@@ -33,8 +33,8 @@ Public Class clsDataAccess
         If Not pDBFactory Is Nothing Then
             pDBFactory = Nothing
         End If
-        If Not LoggerProvIDer Is Nothing Then
-            LoggerProvIDer = Nothing
+        If Not LoggerProvider Is Nothing Then
+            LoggerProvider = Nothing
         End If
     End Sub
 
@@ -58,7 +58,7 @@ Public Class clsDataAccess
         Catch ex As Exception
             ' The error is logged and rethrown, so False is never returned; callers see the
             ' original exception.
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "接続時にエラーが発生しました。", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "接続時にエラーが発生しました。", "[" & ex.Message & "]")
             Throw
         End Try
 
@@ -70,7 +70,7 @@ Public Class clsDataAccess
             pConnection.Close()
             Return True
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "切断時にエラーが発生しました。", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "切断時にエラーが発生しました。", "[" & ex.Message & "]")
             Throw
         End Try
 
@@ -97,7 +97,7 @@ Public Class clsDataAccess
             pTransaction = pConnection.BeginTransaction
             Return True
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "トランザクション開始時にエラーが発生しました。", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "トランザクション開始時にエラーが発生しました。", "[" & ex.Message & "]")
             Throw
         End Try
 
@@ -109,7 +109,7 @@ Public Class clsDataAccess
             pTransaction = pConnection.BeginTransaction(iLevel)
             Return True
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, " トランザクション[Level=" & CInt(iLevel) & "]開始時にエラーが発生しました。", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, " トランザクション[Level=" & CInt(iLevel) & "]開始時にエラーが発生しました。", "[" & ex.Message & "]")
             Throw
         End Try
 
@@ -132,11 +132,11 @@ Public Class clsDataAccess
             Else
                 ' With no transaction the error is logged and False is returned instead of
                 ' throwing.
-                If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, " コミット時にエラーが発生しました。", "[トランザクションが開始されていません。]")
+                If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, " コミット時にエラーが発生しました。", "[トランザクションが開始されていません。]")
                 Return False
             End If
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "コミット時にエラーが発生しました。", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "コミット時にエラーが発生しました。", "[" & ex.Message & "]")
             Throw
         End Try
 
@@ -150,11 +150,11 @@ Public Class clsDataAccess
                 pTransaction = Nothing
                 Return True
             Else
-                If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, " ロールバック時にエラーが発生しました。", "[トランザクションが開始されていません。]")
+                If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, " ロールバック時にエラーが発生しました。", "[トランザクションが開始されていません。]")
                 Return False
             End If
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, " ロールバック時にエラーが発生しました。", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, " ロールバック時にエラーが発生しました。", "[" & ex.Message & "]")
             Throw
         End Try
 
@@ -213,7 +213,7 @@ Public Class clsDataAccess
                 cmd.ExecuteNonQuery()
             End Using
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "バックアップ時にエラーが発生しました。", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "バックアップ時にエラーが発生しました。", "[" & ex.Message & "]")
             Throw
         End Try
 

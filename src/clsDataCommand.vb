@@ -6,7 +6,7 @@ Imports System.Text
 ''' adapter's SelectCommand from the last Fill.
 ''' </summary>
 Public Class clsDataCommand
-    Public LoggerProvIDer As clsLogger = Nothing
+    Public LoggerProvider As clsLogger = Nothing
     Public Table As DataTable
     Private pDataAccess As clsDataAccess
     Private pAdapter As DbDataAdapter
@@ -22,17 +22,17 @@ Public Class clsDataCommand
         pAdapter = Nothing
         Table = Nothing
         pTableType = GetType(DataTable)
-        LoggerProvIDer = Nothing
+        LoggerProvider = Nothing
     End Sub
 
-    Public Sub New(ByRef IDataAccess As clsDataAccess)
-        pDataAccess = IDataAccess
+    Public Sub New(ByRef iDataAccess As clsDataAccess)
+        pDataAccess = iDataAccess
         pAdapter = pDataAccess.DBFactory.CreateDataAdapter
         Table = Nothing
         pTableType = GetType(DataTable)
         ' The logger is copied once; replacing it on clsDataAccess later is not seen by this
         ' command.
-        LoggerProvIDer = pDataAccess.LoggerProvIDer
+        LoggerProvider = pDataAccess.LoggerProvider
     End Sub
 
     Public Sub Dispose()
@@ -125,7 +125,7 @@ Public Class clsDataCommand
             pTableName = Table.TableName
             Return True
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "データ取得時にエラーが発生しました", "[" & ex.Message & "] " & vbNewLine & OutPutSql(iSqlString, pParamCol) & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "データ取得時にエラーが発生しました", "[" & ex.Message & "] " & vbNewLine & OutPutSql(iSqlString, pParamCol) & "]")
             Throw
         Finally
             ' Only the local reference is dropped; the command remains the adapter's
@@ -198,7 +198,7 @@ Public Class clsDataCommand
 
             Return True
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "データ更新時にエラーが発生しました", "[" & ex.Message & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "データ更新時にエラーが発生しました", "[" & ex.Message & "]")
 
             Throw
         End Try
@@ -252,7 +252,7 @@ Public Class clsDataCommand
 
             Return True
         Catch ex As Exception
-            If Not LoggerProvIDer Is Nothing Then LoggerProvIDer.WriteError(Me, "SQL実行時にエラーが発生しました", "[" & ex.Message & "] " & vbNewLine & OutPutSql(iSqlString, pParamCol) & "]")
+            If Not LoggerProvider Is Nothing Then LoggerProvider.WriteError(Me, "SQL実行時にエラーが発生しました", "[" & ex.Message & "] " & vbNewLine & OutPutSql(iSqlString, pParamCol) & "]")
             Throw
         Finally
         End Try
@@ -282,17 +282,17 @@ Public Class clsDataCommand
         End Set
     End Property
 
-    Private Function OutPutSql(iSQL As String, IDbParamCol As DbParameterCollection) As String
+    Private Function OutPutSql(iSQL As String, iDbParamCol As DbParameterCollection) As String
         Dim sb As StringBuilder
 
-        If LoggerProvIDer Is Nothing Then
+        If LoggerProvider Is Nothing Then
             OutPutSql = String.Empty
         Else
             sb = New StringBuilder
             sb.Append("[SQL]" & iSQL)
-            If Not IDbParamCol Is Nothing Then
+            If Not iDbParamCol Is Nothing Then
                 sb.Append(vbNewLine).Append("[Parameters]")
-                For Each pdb As DbParameter In IDbParamCol
+                For Each pdb As DbParameter In iDbParamCol
                     sb.Append(pdb.ParameterName).Append("=").Append(pdb.Value).Append(",")
                 Next
             End If

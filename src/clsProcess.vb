@@ -13,12 +13,12 @@ Public Class clsProcess
         ' Stays False unless Process.Start returns without throwing. Only a Win32Exception becomes
         ' a warning; any other exception goes to the caller.
         Dim blStartResult As Boolean = False
-        Dim objStartInfo As Process = Nothing
+        Dim objProcess As Process = Nothing
 
         Try
             Try
                 ''ファイル名の前後を""で囲まないとエラーになる（2013/8）
-                objStartInfo = Process.Start("""" & p_str_fileName & """")
+                objProcess = Process.Start("""" & p_str_fileName & """")
                 blStartResult = True
             Catch ex As System.ComponentModel.Win32Exception
                 gLogger.WriteError(My.Application.Info.AssemblyName, ex.Message)
@@ -26,10 +26,10 @@ Public Class clsProcess
             Finally
                 ' Process.Start can return Nothing when no new process is started, hence the
                 ' check. Close frees the handle only; the opened program keeps running.
-                If Not objStartInfo Is Nothing Then objStartInfo.Close()
+                If Not objProcess Is Nothing Then objProcess.Close()
             End Try
         Finally
-            If Not objStartInfo Is Nothing Then objStartInfo.Dispose()
+            If Not objProcess Is Nothing Then objProcess.Dispose()
         End Try
 
         Return blStartResult

@@ -23,11 +23,11 @@ Public Class clsRegistry
     ''' Example: base "ProDMAdministratorkit" with APPNAME_SUB "2" gives "ProDMAdministratorkit_2".
     ''' </summary>
     Private Shared Function getAppFullName(ByVal p_strAppBaseName As String) As String
-        Dim p_strAppName = p_strAppBaseName
+        Dim strAppName = p_strAppBaseName
         If Not String.IsNullOrEmpty(APPNAME_SUB) Then
-            p_strAppName = p_strAppBaseName & "_" & APPNAME_SUB
+            strAppName = p_strAppBaseName & "_" & APPNAME_SUB
         End If
-        Return p_strAppName
+        Return strAppName
     End Function
 
     ''' <summary>

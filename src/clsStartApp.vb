@@ -63,7 +63,7 @@ Public Class clsStartApp
                 ' On a connection failure the method logs, shows a message and returns before any
                 ' handlers are attached or the menu opens, so the application ends.
                 gDa = New clsDataAccess(gSe.DBProvider)
-                gDa.LoggerProvIDer = gLogger
+                gDa.LoggerProvider = gLogger
                 gDa.Connect(gSe.DBConnString)
             Catch ex As Exception
 

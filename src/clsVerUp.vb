@@ -205,7 +205,7 @@ Public Class clsVerUp
 
         ' Replaces the shared gDa connection that the upgrade steps use.
         gDa = New clsDataAccess(gSe.DBProvider)                          'データアクセスオブジェクト
-        gDa.LoggerProvIDer = gLogger
+        gDa.LoggerProvider = gLogger
 
         gDa.Connect(gSe.DBConnString)
 

@@ -283,7 +283,7 @@ Public Class frmDictionary
         For Each strCondition As String In Split(p_drItem("InputCondition").ToString, " ")
             If strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_AlphaNumericCode) Then
                 blIsProper = clsCommon.checkAlphaNumeric(p_strValue)
-            ElseIf strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_NumericCode) Then
+            ElseIf strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_AlphaNumericMarkCode) Then
                 blIsProper = clsCommon.checkAlphaNumericMark(p_strValue)
             ElseIf strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_DecimalCode) Then
                 blIsProper = clsCommon.checkDecimal(p_strValue)

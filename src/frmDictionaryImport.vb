@@ -633,8 +633,8 @@ Public Class frmDictionaryImport
                     If strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_AlphaNumericCode) Then
                         '半角英数チェック
                         blIsProper = clsCommon.checkAlphaNumeric(strTrimValue)
-                    ElseIf strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_NumericCode) Then
-                        '数値チェック
+                    ElseIf strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_AlphaNumericMarkCode) Then
+                        '半角英数記号チェック
                         blIsProper = clsCommon.checkAlphaNumericMark(strTrimValue)
                     ElseIf strCondition = CStr(clsConst.ConstItemComboList.ConSt_ItemCombo_DecimalCode) Then
                         '小数許可チェック

@@ -57,7 +57,7 @@ Public Class AppHarness
             Throw ex.InnerException
         End Try
         gDa = New clsDataAccess(gSe.DBProvider)
-        gDa.LoggerProvIDer = gLogger
+        gDa.LoggerProvider = gLogger
         gDa.Connect(gSe.DBConnString)
     End Sub
 
