@@ -45,10 +45,10 @@ Public Class clsFormControlAdmin
             AdminForm.Text = Localize(AdminForm.Name)
         End If
 
-        ' getAllContorls returns every nested control, each parent before its children, so
+        ' getAllControls returns every nested control, each parent before its children, so
         ' controls inside user controls are also locked, localized and limited. The three steps
         ' run in this order for each control.
-        For Each objControl In getAllContorls(AdminForm)
+        For Each objControl In getAllControls(AdminForm)
             'Lock制御
             setLockFormControl(objControl)
 
@@ -93,7 +93,7 @@ Public Class clsFormControlAdmin
         gLogger.WriteInfo4StartMethod()
 
 
-        Dim objObject As Object = Nothing
+        Dim objCaptionControl As Object = Nothing
         ' For a compound control the localization key is the outer control's name, but the caption
         ' goes onto its inner label.
         Dim htControl As New Hashtable()
@@ -109,22 +109,22 @@ Public Class clsFormControlAdmin
         ElseIf TypeOf (p_objControl) Is uctItemAttribute Then
             ' uctItemAttribute is the exception: its group box and two options are localized under
             ' their own names, and the outer name is not used.
-            objObject = TryCast(p_objControl, uctItemAttribute).grpAttribute
-            htControl.Add(objObject.Name, objObject)
-            objObject = TryCast(p_objControl, uctItemAttribute).optEnable
-            htControl.Add(objObject.Name, objObject)
-            objObject = TryCast(p_objControl, uctItemAttribute).optHide
-            htControl.Add(objObject.Name, objObject)
+            objCaptionControl = TryCast(p_objControl, uctItemAttribute).grpAttribute
+            htControl.Add(objCaptionControl.Name, objCaptionControl)
+            objCaptionControl = TryCast(p_objControl, uctItemAttribute).optEnable
+            htControl.Add(objCaptionControl.Name, objCaptionControl)
+            objCaptionControl = TryCast(p_objControl, uctItemAttribute).optHide
+            htControl.Add(objCaptionControl.Name, objCaptionControl)
         Else
             htControl.Add(p_objControl.Name, p_objControl)
         End If
 
         For Each strControlName As String In htControl.Keys
             If Localize.ItemExist(strControlName) Then
-                objObject = htControl(strControlName)
+                objCaptionControl = htControl(strControlName)
                 ' Text is set late-bound through Object, so every stored value must expose a Text
                 ' property.
-                objObject.Text = Localize(strControlName)
+                objCaptionControl.Text = Localize(strControlName)
             End If
         Next
 
@@ -185,7 +185,7 @@ Public Class clsFormControlAdmin
         Return objControl
     End Function
 
-    Public Shared Function getAllContorls(p_objControl As Control) As Control()
+    Public Shared Function getAllControls(p_objControl As Control) As Control()
         gLogger.WriteInfo4StartMethod()
 
         Dim alControls As New ArrayList
@@ -194,7 +194,7 @@ Public Class clsFormControlAdmin
         For Each objControl As Control In p_objControl.Controls
             alControls.Add(objControl)
 
-            alControls.AddRange(getAllContorls(objControl))
+            alControls.AddRange(getAllControls(objControl))
         Next
 
         ' Passing the element type gives a typed Control array rather than Object.
@@ -388,7 +388,7 @@ Public Class clsFormControlAdmin
         ''' <summary>
         ''' Blank or whitespace-only values fail, and the item name is used in the message.
         ''' </summary>
-        Public Shared Function checkNecesarry(p_strValue As String, p_strItemName As String) As Boolean
+        Public Shared Function checkNecessary(p_strValue As String, p_strItemName As String) As Boolean
             gLogger.WriteInfo4StartMethod()
 
             If String.IsNullOrWhiteSpace(p_strValue) Then

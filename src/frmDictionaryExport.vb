@@ -111,7 +111,7 @@ Public Class frmDictionaryExport
         gLogger.WriteInfo4StartMethod()
         checkInput = False
         Dim strExportFile = txtOutputDicFile.Text.Trim
-        If Not clsFormControlAdmin.EditItem.checkNecesarry(strExportFile, lblOutputDicFile.Text) Then
+        If Not clsFormControlAdmin.EditItem.checkNecessary(strExportFile, lblOutputDicFile.Text) Then
             Exit Function
         End If
         ' Only the name part is validated; the extension comes from the template.

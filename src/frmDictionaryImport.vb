@@ -163,7 +163,7 @@ Public Class frmDictionaryImport
         Dim wrkStr As String
 
         wrkStr = txtImportDicFile.Text.Trim
-        If Not clsFormControlAdmin.EditItem.checkNecesarry(wrkStr, lblImportDicFile.Text) Then
+        If Not clsFormControlAdmin.EditItem.checkNecessary(wrkStr, lblImportDicFile.Text) Then
             Return False
         End If
 

@@ -66,7 +66,7 @@ Public Class frmGroupShapeItem
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub frmGroupShape_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmGroupShapeItem_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         gLogger.WriteInfo4StartMethod()
 
@@ -772,15 +772,15 @@ Public Class frmGroupShapeItem
         Me.uctInputLength.Enabled = True
 
         '' 選択された項目タイプ
-        Dim seletedItemType As Object = Me.uctItemType.ddlValue.SelectedValue
+        Dim selectedItemType As Object = Me.uctItemType.ddlValue.SelectedValue
 
-        If seletedItemType = clsTableItem.ItemType.TYPE_EXT_COMBO _
-            OrElse seletedItemType = clsTableItem.ItemType.TYPE_EXT_CHECK _
-            OrElse seletedItemType = clsTableItem.ItemType.TYPE_EXT_RADIO Then
+        If selectedItemType = clsTableItem.ItemType.TYPE_EXT_COMBO _
+            OrElse selectedItemType = clsTableItem.ItemType.TYPE_EXT_CHECK _
+            OrElse selectedItemType = clsTableItem.ItemType.TYPE_EXT_RADIO Then
 
             Me.uctItemDataList.Visible = True
 
-        ElseIf seletedItemType = clsTableItem.ItemType.TYPE_EXT_DECISION_TREE Then
+        ElseIf selectedItemType = clsTableItem.ItemType.TYPE_EXT_DECISION_TREE Then
 
             Me.cmdDecTree.Visible = True
 
@@ -790,7 +790,7 @@ Public Class frmGroupShapeItem
             Me.uctInputLength.Enabled = False
             Me.uctInputLength.txtValue.Text = 0
 
-        ElseIf seletedItemType = clsTableItem.ItemType.TYPE_EXT_AUTO_COMPUTE Then
+        ElseIf selectedItemType = clsTableItem.ItemType.TYPE_EXT_AUTO_COMPUTE Then
 
             Me.cmdAutoCompute.Visible = True
 
@@ -800,7 +800,7 @@ Public Class frmGroupShapeItem
             Me.uctInputLength.Enabled = False
             Me.uctInputLength.txtValue.Text = 0
 
-        ElseIf seletedItemType = clsTableItem.ItemType.TYPE_EXT_CROSSMATRIX Then
+        ElseIf selectedItemType = clsTableItem.ItemType.TYPE_EXT_CROSSMATRIX Then
 
             Me.cmdCrossMatrix.Visible = True
 

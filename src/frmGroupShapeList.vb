@@ -59,7 +59,7 @@ Public Class frmGroupShapeList
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub frmShapeGroupItemList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmGroupShapeList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         gLogger.WriteInfo4StartMethod()
 
         '初期化
@@ -95,7 +95,7 @@ Public Class frmGroupShapeList
                 ' level-0 branch.
                 If drTreeItem.Table.Columns.Contains("Type") Then
                     '図形グループ情報以外の場合
-                    If CType(drTreeItem("Type").ToString, Double) = 9 Then
+                    If CType(drTreeItem("Type").ToString, Double) = clsTableItem.ItemType.TYPE_PAGE Then
                         'タブページの場合
                         trvGroupItem.ContextMenuStrip = cmsTab
 
@@ -111,7 +111,7 @@ Public Class frmGroupShapeList
                         Dim blNotDelFlag As Boolean = clsTableGroupItem.isUserDefineNotDelItem(drTreeItem("UserDefineFlag").ToString)
                         'システム固定の場合、移動不可
                         tsmDelTab.Enabled = Not (blSystemFlag Or blNotDelFlag)              'タブページ削除
-                    ElseIf CType(drTreeItem("Type").ToString, Double) = 18 Then
+                    ElseIf CType(drTreeItem("Type").ToString, Double) = clsTableItem.ItemType.TYPE_EXT_CLASSIFICATION Then
                         '分類項目の場合
                         tsmAddExtItem.Enabled = Not clsTableGroupItem.isSystemItem(drTreeItem("SystemFlag").ToString)                 '新規拡張項目の追加
                         tsmDelExtClass.Enabled = Not clsTableGroupItem.isSystemItem(drTreeItem("SystemFlag").ToString)                '拡張項目分類項目の削除
@@ -124,10 +124,10 @@ Public Class frmGroupShapeList
                         tsmMoveExtItem.Enabled = clsTableGroupItem.isUserDefineItem(drTreeItem("UserDefineFlag").ToString)     '項目移動
 
                         trvGroupItem.ContextMenuStrip = cmsExtItem
-                    ElseIf CType(drTreeItem("Type").ToString, Double) = 8 And drTreeItem("Name").ToString = gSe("ProcessInfoObjectName") Then
+                    ElseIf CType(drTreeItem("Type").ToString, Double) = clsTableItem.ItemType.TYPE_PROCESS_INFO_OBJECT And drTreeItem("Name").ToString = gSe("ProcessInfoObjectName") Then
                         '工程情報	の場合
                         trvGroupItem.ContextMenuStrip = cmsProcessInfo
-                    ElseIf CType(drTreeItem("Type").ToString, Double) = 15 Then
+                    ElseIf CType(drTreeItem("Type").ToString, Double) = clsTableItem.ItemType.TYPE_PROCESS_INFO Then
                         tsmDelProcessInfoItem.Enabled = clsTableGroupItem.isUserDefineItem(drTreeItem("UserDefineFlag").ToString)      '工程情報	の場合
 
                         trvGroupItem.ContextMenuStrip = cmsProcessInfoItem
@@ -146,12 +146,12 @@ Public Class frmGroupShapeList
 
                         'リストブロック無しあるいは画像ブロックありの場合、欄外記載設定不可
                         Select Case drTreeItem("Id").ToString
-                            Case 0
+                            Case clsTableGroupShape.F_GROUP_ID_COMMON
                                 tsmAddTab.Enabled = False
                                 tsmMemoSetting.Enabled = False
                                 tsmDetailDispSetting.Enabled = False
                                 tsmShapeNoDispSetting.Enabled = False
-                            Case 1
+                            Case clsTableGroupShape.F_GROUP_ID_DIAGRAM
                                 tsmAddTab.Enabled = True
                                 tsmMemoSetting.Enabled = False
                                 tsmDetailDispSetting.Enabled = False
@@ -628,7 +628,7 @@ Public Class frmGroupShapeList
 
         Dim ndTvMain As TreeNode = trvGroupItem.SelectedNode
         Dim ndTvParent As TreeNode = ndTvMain.Parent
-        Dim ndTvDistinction As TreeNode
+        Dim ndTvDestination As TreeNode
         Using frmMoveDialog As New frmSelectExtClass
             frmMoveDialog.ItemData = TryCast(ndTvMain.Tag, DataRow)
 
@@ -643,9 +643,9 @@ Public Class frmGroupShapeList
                 Dim colNdSub As ArrayList = trvGroupItem.GetAllNodes(Nothing)
                 For Each ndSub As TreeNode In colNdSub
                     If ndSub.Name = strKey Then
-                        ndTvDistinction = ndSub
-                        setTreeNodeChildItem(ndTvDistinction, getGroupItemData())
-                        ndTvDistinction.Expand()
+                        ndTvDestination = ndSub
+                        setTreeNodeChildItem(ndTvDestination, getGroupItemData())
+                        ndTvDestination.Expand()
                     End If
                 Next
             End If
@@ -692,7 +692,7 @@ Public Class frmGroupShapeList
 
             Dim nodeGrpItem As TreeNode
             Dim nodeTreeItem As TreeNode
-            Dim strWk As String
+            Dim strFilter As String
 
             For Each drGrpItem As DataRow In dtGrpShape.Rows
                 nodeGrpItem = New TreeNode(drGrpItem("Name").ToString)
@@ -700,11 +700,11 @@ Public Class frmGroupShapeList
                 .Nodes.Add(nodeGrpItem)
 
                 'タブページ情報をセット
-                strWk = "(" & "ShapeId = " & drGrpItem("Id") & ")" _
+                strFilter = "(" & "ShapeId = " & drGrpItem("Id") & ")" _
                                & " AND " & "(" & "ParentItemShapeId" & " = 0 " & " Or " & "ParentItemShapeId" & " IS NULL ) " _
                                & " AND " & "(" & "ParentItemId" & " = 0 " & " Or " & "ParentItemId" & " IS NULL ) "
 
-                For Each drGrpTab As DataRow In dtGroupItem.Select(strWk, "DisplayOrder")
+                For Each drGrpTab As DataRow In dtGroupItem.Select(strFilter, "DisplayOrder")
                     nodeTreeItem = New TreeNode(drGrpTab("DispName").ToString)
                     nodeTreeItem.Tag = drGrpTab
                     ' The node name "ShapeId:Id" is the key used by the key lookups in

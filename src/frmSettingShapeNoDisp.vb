@@ -10,7 +10,7 @@ Public Class frmSettingShapeNoDisp
         ' Add any initialization after the InitializeComponent() call.
     End Sub
 
-    Private Sub frmSettingDetailDisp_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmSettingShapeNoDisp_Load(sender As Object, e As EventArgs) Handles Me.Load
         gLogger.WriteInfo4StartMethod()
 
         init()
