@@ -383,8 +383,8 @@ Public Class clsTableDictionaryData
     ''' Must equal clsCustomData.Item.F_CUSTOMDATANAME_DICTIONARYGROUPID.
     ''' </summary>
     Public Const F_DICTIONARY_COLUMN_GROUPID_NAME As String = "bp_DictionaryGroupID"                          '大分類ID
-    Public Const F_DICTIONARY_DDL_ALLBALUE As String = "(全て)"          '全て
-    Public Const F_DICTIONARY_DDL_BLANKBALUE As String = "(空白)"        'ブランク
+    Public Const F_DICTIONARY_DDL_ALLVALUE As String = "(全て)"          '全て
+    Public Const F_DICTIONARY_DDL_BLANKVALUE As String = "(空白)"        'ブランク
 
     ''' <summary>
     ''' Must equal clsCustomData.Item.F_CUSTOMDATANAME_DICTIONARYID.

@@ -194,9 +194,9 @@ Public Class clsExcelBook
         Dim rtnInt As Integer = 0
 
         If _AccessedDataHash.Contains(p_str_sheetName) = True Then
-            Dim accessdHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
-            If accessdHash.Contains(MAX_ROW) = True Then
-                rtnInt = CInt(accessdHash(MAX_ROW))
+            Dim accessedHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
+            If accessedHash.Contains(MAX_ROW) = True Then
+                rtnInt = CInt(accessedHash(MAX_ROW))
             End If
         End If
 
@@ -219,34 +219,34 @@ Public Class clsExcelBook
         Dim rtnInt As Integer = 0
 
         If _AccessedDataHash.Contains(p_str_sheetName) = True Then
-            Dim accessdHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
-            If accessdHash.Contains(MIN_ROW) = True Then
-                rtnInt = CInt(accessdHash(MIN_ROW))
+            Dim accessedHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
+            If accessedHash.Contains(MIN_ROW) = True Then
+                rtnInt = CInt(accessedHash(MIN_ROW))
             End If
         End If
 
         Return rtnInt
     End Function
-    Public Function GetAccessdMaxColumn(ByVal p_str_sheetName As String) As Integer
+    Public Function GetAccessedMaxColumn(ByVal p_str_sheetName As String) As Integer
         Dim rtnInt As Integer = 0
 
         If _AccessedDataHash.Contains(p_str_sheetName) = True Then
-            Dim accessdHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
-            If accessdHash.Contains(MAX_COLUMN) = True Then
-                rtnInt = CInt(accessdHash(MAX_COLUMN))
+            Dim accessedHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
+            If accessedHash.Contains(MAX_COLUMN) = True Then
+                rtnInt = CInt(accessedHash(MAX_COLUMN))
             End If
         End If
 
         Return rtnInt
     End Function
 
-    Public Function GetAccessdMinColumn(ByVal p_str_sheetName As String) As Integer
+    Public Function GetAccessedMinColumn(ByVal p_str_sheetName As String) As Integer
         Dim rtnInt As Integer = 0
 
         If _AccessedDataHash.Contains(p_str_sheetName) = True Then
-            Dim accessdHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
-            If accessdHash.Contains(MIN_COLUMN) = True Then
-                rtnInt = CInt(accessdHash(MIN_COLUMN))
+            Dim accessedHash As Hashtable = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
+            If accessedHash.Contains(MIN_COLUMN) = True Then
+                rtnInt = CInt(accessedHash(MIN_COLUMN))
             End If
         End If
 
@@ -260,11 +260,10 @@ Public Class clsExcelBook
     ''' as they were.
     ''' </summary>
     Friend Function Open(ByVal p_str_excelPath As String, Optional ByVal p_bool_visible As Boolean = False, _
-                         Optional ByVal p_bool_displayAllert As Boolean = False, _
+                         Optional ByVal p_bool_displayAlert As Boolean = False, _
                          Optional ByVal p_blAddMode As Boolean = False) As Boolean
 
-        Dim xlsSheets As Object
-        Dim resultSheet As Object = Nothing
+        Dim xlsSheets As Object = Nothing
 
         Dim xlsBoot As Object = zGetExcelApplication()
         If (xlsBoot Is Nothing) Then Return False
@@ -272,7 +271,7 @@ Public Class clsExcelBook
         ' Screen updating stays off after Open. Only showApplication turns it back on.
         xlsBoot.ScreenUpdating = False
         xlsBoot.Visible = p_bool_visible
-        xlsBoot.DisplayAlerts = p_bool_displayAllert
+        xlsBoot.DisplayAlerts = p_bool_displayAlert
 
         Dim xlsBooks As Object = xlsBoot.Workbooks
         Dim xlsBook As Object
@@ -285,8 +284,8 @@ Public Class clsExcelBook
         '模板excel时候获取sheet出错，做一个循环，总计5次
         For i As Integer = 0 To 5
             Try
-                resultSheet = xlsBook.Worksheets
-                If resultSheet IsNot Nothing Then
+                xlsSheets = xlsBook.Worksheets
+                If xlsSheets IsNot Nothing Then
                     Exit For
                 End If
 
@@ -298,8 +297,6 @@ Public Class clsExcelBook
 
             End Try
         Next
-
-        xlsSheets = resultSheet
 
         _ExcelApplication = xlsBoot
         _excelBooks = xlsBooks
@@ -763,37 +760,37 @@ Public Class clsExcelBook
     ''' 9 leave minRow 2 and maxRow 9.
     ''' </summary>
     Public Sub zSetAccessedMinAndMaxRow(ByVal p_str_sheetName As String, ByVal p_int_row As Integer)
-        Dim accessdHash As New Hashtable
+        Dim accessedHash As New Hashtable
 
         If _AccessedDataHash.Contains(p_str_sheetName) = True Then
-            accessdHash = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
+            accessedHash = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
 
             ' The row and column setters share one table per sheet. When the column setter created
             ' the table first, the row keys are missing here and both are started from this row.
-            If accessdHash.Contains(MIN_ROW) = False Or accessdHash.Contains(MAX_ROW) = False Then
-                accessdHash.Remove(MIN_ROW)
-                accessdHash.Remove(MAX_ROW)
-                accessdHash.Add(MIN_ROW, p_int_row)
-                accessdHash.Add(MAX_ROW, p_int_row)
+            If accessedHash.Contains(MIN_ROW) = False Or accessedHash.Contains(MAX_ROW) = False Then
+                accessedHash.Remove(MIN_ROW)
+                accessedHash.Remove(MAX_ROW)
+                accessedHash.Add(MIN_ROW, p_int_row)
+                accessedHash.Add(MAX_ROW, p_int_row)
 
             Else
                 ' Hashtable values are replaced by Remove and Add. Either way the result is the
                 ' same as setting the item.
-                If CInt(accessdHash.Item(MIN_ROW)) > p_int_row Then
-                    accessdHash.Remove(MIN_ROW)
-                    accessdHash.Add(MIN_ROW, p_int_row)
+                If CInt(accessedHash.Item(MIN_ROW)) > p_int_row Then
+                    accessedHash.Remove(MIN_ROW)
+                    accessedHash.Add(MIN_ROW, p_int_row)
                 End If
 
-                If CInt(accessdHash.Item(MAX_ROW)) < p_int_row Then
-                    accessdHash.Remove(MAX_ROW)
-                    accessdHash.Add(MAX_ROW, p_int_row)
+                If CInt(accessedHash.Item(MAX_ROW)) < p_int_row Then
+                    accessedHash.Remove(MAX_ROW)
+                    accessedHash.Add(MAX_ROW, p_int_row)
                 End If
             End If
 
         Else
-            accessdHash.Add(MIN_ROW, p_int_row)
-            accessdHash.Add(MAX_ROW, p_int_row)
-            _AccessedDataHash.Add(p_str_sheetName, accessdHash)
+            accessedHash.Add(MIN_ROW, p_int_row)
+            accessedHash.Add(MAX_ROW, p_int_row)
+            _AccessedDataHash.Add(p_str_sheetName, accessedHash)
         End If
     End Sub
 
@@ -802,31 +799,31 @@ Public Class clsExcelBook
     ''' sheet's table.
     ''' </summary>
     Public Sub zSetAccessedMinAndMaxColumn(ByVal p_str_sheetName As String, ByVal p_int_column As Integer)
-        Dim accessdHash As New Hashtable
+        Dim accessedHash As New Hashtable
 
         If _AccessedDataHash.Contains(p_str_sheetName) = True Then
-            accessdHash = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
+            accessedHash = CType(_AccessedDataHash.Item(p_str_sheetName), Hashtable)
 
-            If accessdHash.Contains(MIN_COLUMN) = False Or accessdHash.Contains(MAX_COLUMN) = False Then
-                accessdHash.Remove(MIN_COLUMN)
-                accessdHash.Remove(MAX_COLUMN)
-                accessdHash.Add(MIN_COLUMN, p_int_column)
-                accessdHash.Add(MAX_COLUMN, p_int_column)
+            If accessedHash.Contains(MIN_COLUMN) = False Or accessedHash.Contains(MAX_COLUMN) = False Then
+                accessedHash.Remove(MIN_COLUMN)
+                accessedHash.Remove(MAX_COLUMN)
+                accessedHash.Add(MIN_COLUMN, p_int_column)
+                accessedHash.Add(MAX_COLUMN, p_int_column)
             Else
-                If CInt(accessdHash.Item(MIN_COLUMN)) > p_int_column Then
-                    accessdHash.Remove(MIN_COLUMN)
-                    accessdHash.Add(MIN_COLUMN, p_int_column)
+                If CInt(accessedHash.Item(MIN_COLUMN)) > p_int_column Then
+                    accessedHash.Remove(MIN_COLUMN)
+                    accessedHash.Add(MIN_COLUMN, p_int_column)
                 End If
 
-                If CInt(accessdHash.Item(MAX_COLUMN)) < p_int_column Then
-                    accessdHash.Remove(MAX_COLUMN)
-                    accessdHash.Add(MAX_COLUMN, p_int_column)
+                If CInt(accessedHash.Item(MAX_COLUMN)) < p_int_column Then
+                    accessedHash.Remove(MAX_COLUMN)
+                    accessedHash.Add(MAX_COLUMN, p_int_column)
                 End If
             End If
         Else
-            accessdHash.Add(MIN_COLUMN, p_int_column)
-            accessdHash.Add(MAX_COLUMN, p_int_column)
-            _AccessedDataHash.Add(p_str_sheetName, accessdHash)
+            accessedHash.Add(MIN_COLUMN, p_int_column)
+            accessedHash.Add(MAX_COLUMN, p_int_column)
+            _AccessedDataHash.Add(p_str_sheetName, accessedHash)
         End If
     End Sub
 
@@ -1034,7 +1031,6 @@ Public Class clsExcelBook
     Public Function GetLastCellRow(ByVal p_str_sheetName As String) As Integer
 
 
-        Dim xlCellTypeLastCell As Integer = 11
         Dim lastRight As Object
         Dim sheet As Object
         Dim cells As Object
@@ -1247,14 +1243,14 @@ Public Class clsExcelBook
     '-----------------------------------------------------------------------------------------------------------
     '拡張子を取得する
     '-----------------------------------------------------------------------------------------------------------
-    Public Function getFileExtention(ByVal p_blMacroEnable As Boolean) As String
+    Public Function getFileExtension(ByVal p_blMacroEnable As Boolean) As String
 
         If isAppVersionOver2007() = False Then
-            getFileExtention = ".xls"
+            getFileExtension = ".xls"
         ElseIf p_blMacroEnable = False Then
-            getFileExtention = ".xlsx"
+            getFileExtension = ".xlsx"
         Else
-            getFileExtention = ".xlsm"
+            getFileExtension = ".xlsm"
         End If
     End Function
 
@@ -1617,12 +1613,12 @@ Public Class clsExcelBook
         sourceSheet = zGetSheet(p_str_sourceSheetName)
 
         Dim position As Object
-        Dim sourceSheetInteger As Integer
+        Dim positionIndex As Integer
         '後ろにコピーするシート名の位置を設定する
         position = zGetSheet(p_str_after)
-        sourceSheetInteger = CInt(position.index)
+        positionIndex = CInt(position.index)
 
-        Dim sh = sourceSheet.visible
+        Dim sourceSheetVisible = sourceSheet.visible
         ' The source is made visible before copying so that its copy is visible. The loop below
         ' then locates the copy as the first visible sheet after the anchor.
         sourceSheet.visible = True
@@ -1630,14 +1626,14 @@ Public Class clsExcelBook
 
         '指定されたシートの直下にコピーする
         sourceSheet.copy(after:=position)
-        While _excelSheets.item(sourceSheetInteger + 1).visible = False
-            sourceSheetInteger = sourceSheetInteger + 1
+        While _excelSheets.item(positionIndex + 1).visible = False
+            positionIndex = positionIndex + 1
         End While
 
         ' The source gets back its original visibility once the copy has been located.
-        sourceSheet.visible = sh
+        sourceSheet.visible = sourceSheetVisible
 
-        targetSheet = _excelSheets.item(sourceSheetInteger + 1)
+        targetSheet = _excelSheets.item(positionIndex + 1)
         targetSheet.visible = True
 
         '同名の既存シートを削除する

@@ -57,8 +57,8 @@ Public Class frmDictionary
         Dim dt As DataTable = dgvDictionary.dtTable
         Dim dr As DataRow = dt.NewRow
         Dim strGroupId As String = getSelectedGroupID()
-        If dt.Columns.Contains(clsTableDictionaryData.F_DICTIONARY_COLUMN_GROUPID_NAME) AndAlso strGroupId <> clsTableDictionaryData.F_DICTIONARY_DDL_ALLBALUE _
-            AndAlso strGroupId <> clsTableDictionaryData.F_DICTIONARY_DDL_BLANKBALUE Then
+        If dt.Columns.Contains(clsTableDictionaryData.F_DICTIONARY_COLUMN_GROUPID_NAME) AndAlso strGroupId <> clsTableDictionaryData.F_DICTIONARY_DDL_ALLVALUE _
+            AndAlso strGroupId <> clsTableDictionaryData.F_DICTIONARY_DDL_BLANKVALUE Then
             dr(clsTableDictionaryData.F_DICTIONARY_COLUMN_GROUPID_NAME) = strGroupId
         End If
         dt.Rows.Add(dr)
@@ -164,9 +164,9 @@ Public Class frmDictionary
         Dim dt As DataTable = dgvDictionary.dtTable
         Dim strColumn As String = clsTableDictionaryData.F_DICTIONARY_COLUMN_GROUPID_NAME
         dtGroup.Columns.Add("Value", GetType(String))
-        dtGroup.Rows.Add(clsTableDictionaryData.F_DICTIONARY_DDL_ALLBALUE)
+        dtGroup.Rows.Add(clsTableDictionaryData.F_DICTIONARY_DDL_ALLVALUE)
         If dt.Columns.Contains(strColumn) Then
-            dtGroup.Rows.Add(clsTableDictionaryData.F_DICTIONARY_DDL_BLANKBALUE)
+            dtGroup.Rows.Add(clsTableDictionaryData.F_DICTIONARY_DDL_BLANKVALUE)
             Dim lstGroupId As New List(Of String)
             For Each dr As DataRow In dt.Rows
                 If dr(strColumn).ToString <> "" AndAlso Not lstGroupId.Contains(dr(strColumn).ToString) Then lstGroupId.Add(dr(strColumn).ToString)
@@ -200,9 +200,9 @@ Public Class frmDictionary
         gLogger.WriteInfo4StartMethod()
         Dim strColumn As String = "[" & clsTableDictionaryData.F_DICTIONARY_COLUMN_GROUPID_NAME & "]"
         Select Case getSelectedGroupID()
-            Case clsTableDictionaryData.F_DICTIONARY_DDL_ALLBALUE, ""
+            Case clsTableDictionaryData.F_DICTIONARY_DDL_ALLVALUE, ""
                 dgvDictionary.dtTable.DefaultView.RowFilter = ""
-            Case clsTableDictionaryData.F_DICTIONARY_DDL_BLANKBALUE
+            Case clsTableDictionaryData.F_DICTIONARY_DDL_BLANKVALUE
                 dgvDictionary.dtTable.DefaultView.RowFilter = "ISNULL(" & strColumn & ", '') = ''"
             Case Else
                 dgvDictionary.dtTable.DefaultView.RowFilter = strColumn & " = '" & getSelectedGroupID().Replace("'", "''") & "'"

@@ -148,7 +148,7 @@ Public Class frmDictionaryExport
         Dim strPrevSheet As String = ""
         Dim iRow As Integer
         Dim dtConfigItem, dtDictionaryData As DataTable
-        Dim strLastSheet As String = ""
+        Dim strFirstSheet As String = ""
         Try
             objExcelBook.Open(strShapeTemplateFile, False, False, False)
             dtConfigItem = clsDictionaryExcelFile.ConfigItem.getConfigItemTable
@@ -170,7 +170,7 @@ Public Class frmDictionaryExport
                         strShapeName = CType(.Items.Item(i), DataRowView).Item(.DisplayMember).ToString
                         ' This holds the first selected shape, not the last, so the workbook is
                         ' saved with that sheet selected.
-                        If strLastSheet = "" Then strLastSheet = strShapeName
+                        If strFirstSheet = "" Then strFirstSheet = strShapeName
                         dtDictionaryData = getShapeDictionaryData(strShapeId, dtConfigItem)
 
 
@@ -201,7 +201,7 @@ Public Class frmDictionaryExport
                         If dtDictionaryData.Rows.Count > 1 Then objExcelBook.AutoFit(strShapeName)
                     End If
                 Next
-                If strLastSheet <> "" Then objExcelBook.SelectSheet(strLastSheet)
+                If strFirstSheet <> "" Then objExcelBook.SelectSheet(strFirstSheet)
             End With
 
             ' The template is hidden only after the loop, because every shape sheet is copied from
@@ -335,7 +335,7 @@ Public Class frmDictionaryExport
         Dim strCustomDataNameKey As String = p_drDicItemData("CustomDataName").ToString
         Dim strValue As String = p_drDicItemData("Value").ToString
         Dim strColumnName As String
-        Dim strComItms As String
+        Dim strOutputValue As String
         Dim strDecTreeYes As String = ""
         Dim strDecTreeNo As String = ""
 
@@ -363,9 +363,9 @@ Public Class frmDictionaryExport
                 ' gives the Yes title. If the value is too short for that index, the cell is left
                 ' empty.
                 If intAnsNo * 2 < strValue.Length Then
-                    strComItms = If(CStr(strValue(intAnsNo * 2)) = "1", strDecTreeYes, strDecTreeNo)
+                    strOutputValue = If(CStr(strValue(intAnsNo * 2)) = "1", strDecTreeYes, strDecTreeNo)
                 Else
-                    strComItms = ""
+                    strOutputValue = ""
                 End If
             Else
                 ' Column names containing ":" are per-option columns of a multi-select item. The
@@ -374,12 +374,12 @@ Public Class frmDictionaryExport
                 If strColumnName.Contains(":") Then
                     Dim strItemNo As String = CStr(drConfig("C7"))
                     '複数選択値の場合
-                    strComItms = CStr(CType(IIf(Strings.Split(strValue, gSe("MultiDataDelimiter").ToString).Contains(strItemNo), Localize("PluralSelectValue").ToString, ""), Object))
+                    strOutputValue = CStr(IIf(Strings.Split(strValue, gSe("MultiDataDelimiter").ToString).Contains(strItemNo), Localize("PluralSelectValue").ToString, ""))
                 Else
-                    strComItms = strValue
+                    strOutputValue = strValue
                 End If
             End If
-            r_drOutputData(strColumnName) = strComItms
+            r_drOutputData(strColumnName) = strOutputValue
         Next
         gLogger.WriteInfo4EndMethod()
     End Sub

@@ -197,7 +197,7 @@ Public Class frmDictionaryImport
         gLogger.WriteInfo4StartMethod()
         Dim blRetSuccess As Boolean = True
 
-        Dim fxl As New clsExcelBook
+        Dim objExcelBook As New clsExcelBook
         Dim dt As DataTable
         Dim strError() As String = {}
         Dim strShapeId As String
@@ -208,9 +208,9 @@ Public Class frmDictionaryImport
         Try
             ' The config sheet is read again instead of reusing the table from file selection,
             ' since that workbook was closed and the file may have been edited since.
-            fxl.Open(p_strImportFileName, False, False, True)
-            MaxRow = fxl.GetLastCellRow("DicConfigItem")
-            ConfigItemData = fxl.GetRangeDataTable("DicConfigItem", _
+            objExcelBook.Open(p_strImportFileName, False, False, True)
+            MaxRow = objExcelBook.GetLastCellRow("DicConfigItem")
+            ConfigItemData = objExcelBook.GetRangeDataTable("DicConfigItem", _
                                                    1, _
                                                    1, _
                                                    MaxRow, _
@@ -228,15 +228,15 @@ Public Class frmDictionaryImport
                     If rows.Length <= 0 Then
                         Continue For
                     End If
-                    MaxRow = fxl.GetLastCellRow(strDispName)
+                    MaxRow = objExcelBook.GetLastCellRow(strDispName)
                     ' Shape sheets are read from row 2, across as many columns as the shape has
                     ' config rows.
-                    dt = fxl.GetRangeDataTable(strDispName, _
+                    dt = objExcelBook.GetRangeDataTable(strDispName, _
                                                2, _
                                                1, _
                                                MaxRow, _
                                                rows.Length, False, "C")
-                    If checkInputDictionaryData(dt, rows, fxl, strDispName) Then
+                    If checkInputDictionaryData(dt, rows, objExcelBook, strDispName) Then
                         htExcelData.Add(strShapeId, dt)
                     Else
                         blRetSuccess = False
@@ -253,7 +253,7 @@ Public Class frmDictionaryImport
                 clsCommon.MsgBoxCmn(clsCommon.emMesKind.Warn, "取込ファイルの入力データにエラーが存在します。" + vbCrLf + _
                                                 "次に表示されるファイルの入力エラー情報を参考に取込ファイルを修正してください。", Nothing)
 
-                fxl.showApplication(True)
+                objExcelBook.showApplication(True)
             End If
         Catch ex As Exception
             clsCommon.MsgBoxCmn(clsCommon.emMesKind.Err, "下記の理由によりExcelを起動できませんでした。" & ex.Message, Nothing)
@@ -261,7 +261,7 @@ Public Class frmDictionaryImport
         Finally
             ' Close gets False when validation failed, which is after the workbook was shown to
             ' the user.
-            fxl.Close(blRetSuccess)
+            objExcelBook.Close(blRetSuccess)
         End Try
 
 
@@ -335,13 +335,13 @@ Public Class frmDictionaryImport
                 ' "1-1-2". With no answer at all, "" is stored.
                 If drConfigItem("C7") = 1 Then
                     '意思決定木の場合、最終回答番号を回答値に設定
+                    Dim strErrorMsg As String = ""
                     Dim strAnswerValue As String = ""
-                    Dim strLastAnswerValue As String = ""
                     Dim blIsAnswered As Boolean
-                    buildDecTreeAnswerValue(p_drDictionary, p_drShapeConfigItems, drConfigItem, CStr(drConfigItem("C6")), strValue, strAnswerValue, strLastAnswerValue, blIsAnswered)
+                    buildDecTreeAnswerValue(p_drDictionary, p_drShapeConfigItems, drConfigItem, CStr(drConfigItem("C6")), strValue, strErrorMsg, strAnswerValue, blIsAnswered)
 
                     If blIsAnswered Then
-                        htRet(strCustomDataName) = createDecTreeLastAnswerValue(strLastAnswerValue)
+                        htRet(strCustomDataName) = createDecTreeLastAnswerValue(strAnswerValue)
                     Else
                         htRet(strCustomDataName) = ""
                     End If
@@ -390,7 +390,7 @@ Public Class frmDictionaryImport
         ' Data starts on sheet row 2, so rowExcel tracks the sheet row of drExcel and error marks
         ' land on the right cell. The column is the item's C3 number.
         Dim rowExcel As Integer = 2
-        Dim strDspItemName As String = ""
+        Dim strErrorMsg As String = ""
         Dim strValue As String
         Dim intCustomRow As Integer
         Dim MultiCustomDataList As New Hashtable
@@ -417,7 +417,7 @@ Public Class frmDictionaryImport
 
                 strColName = "C" + intCustomRow.ToString
                 drItem = ItemProperty(CType(drConfigItem("C0"), Integer))
-                strDspItemName = ""
+                strErrorMsg = ""
                 strValue = drExcel(strColName).ToString
                 ' Config rows with no matching item are neither checked nor marked.
                 If drItem IsNot Nothing Then
@@ -433,14 +433,14 @@ Public Class frmDictionaryImport
                         intGroupIDRecord = intCustomRow
                         htDictionaryNumberInfo.Add(intCustomRow.ToString, drConfigItem)
                     End If
-                    If Not checkInputDictionaryDataByItemPorperty(drExcel, p_drShapeConfigItems, drConfigItem, drItem, strValue, strDspItemName) Then
+                    If Not checkInputDictionaryDataByItemProperty(drExcel, p_drShapeConfigItems, drConfigItem, drItem, strValue, strErrorMsg) Then
                         blIsAllPass = False
                     End If
                 End If
 
-                If strDspItemName <> "" Then
+                If strErrorMsg <> "" Then
                     p_clsExcelBook.SetCellInteriorColor(p_strSheetName, rowExcel, intCustomRow, Color.Red)
-                    p_clsExcelBook.setComment(p_strSheetName, rowExcel, intCustomRow, strDspItemName, False)
+                    p_clsExcelBook.setComment(p_strSheetName, rowExcel, intCustomRow, strErrorMsg, False)
                 End If
 
 
@@ -453,13 +453,13 @@ Public Class frmDictionaryImport
                 ' for this row, and it marks each of the two cells separately.
                 For Each strKey As String In htDictionaryNumberInfo.Keys
                     Dim drConfig As DataRow = CType(htDictionaryNumberInfo(strKey), DataRow)
-                    strDspItemName = ""
+                    strErrorMsg = ""
                     intCustomRow = CType(drConfig("C3"), Integer)
 
                     If drConfig("C6") = "bp_DictionaryNumber" AndAlso _
                         strDictionaryNumber.Trim = "" Then
 
-                        strDspItemName = strDictionaryNumberRecordName + "が未入力です"
+                        strErrorMsg = strDictionaryNumberRecordName + "が未入力です"
                         blIsAllPass = False
                     Else
 
@@ -489,7 +489,7 @@ Public Class frmDictionaryImport
                             End If
                         End If
                         If MultiCustomDataList.ContainsKey(strValue) Then
-                            strDspItemName = Replace( _
+                            strErrorMsg = Replace( _
                                 Replace("同一の%DictionaryGroupID%と%DictionaryNumber%の組み合わせは登録できません" _
                                 , CStr(Localize("DictionaryGroupIDText")), strDictionaryGroupIdRecordName) _
                                  , CStr(Localize("DictionaryNumberText")), strDictionaryNumberRecordName)
@@ -499,9 +499,9 @@ Public Class frmDictionaryImport
 
                     End If
 
-                    If strDspItemName <> "" Then
+                    If strErrorMsg <> "" Then
                         p_clsExcelBook.SetCellInteriorColor(p_strSheetName, rowExcel, intCustomRow, Color.Red)
-                        p_clsExcelBook.setComment(p_strSheetName, rowExcel, intCustomRow, strDspItemName, False)
+                        p_clsExcelBook.setComment(p_strSheetName, rowExcel, intCustomRow, strErrorMsg, False)
                     End If
 
                 Next
@@ -515,7 +515,7 @@ Public Class frmDictionaryImport
     End Function
 
 
-    Private Function checkInputDictionaryDataByItemPorperty(p_drDictionary As DataRow, _
+    Private Function checkInputDictionaryDataByItemProperty(p_drDictionary As DataRow, _
                                                             p_drShapeConfigItems As DataRow(),
                                                             p_drConfigItem As DataRow, _
                                                             p_drItem As DataRow, _
@@ -532,15 +532,15 @@ Public Class frmDictionaryImport
 
                 Dim strValue As String = CType(IIf(CBool(clsDictionaryExcelFile.Template.isCheckON(strTrimValue)), p_drConfigItem("C7").ToString, ""), String)
 
-                Dim blIsExsit As Boolean = False
+                Dim blIsExist As Boolean = False
                 For Each drList As DataRow In clsSQLExec.Query.getItemListData(p_drItem("ShapeId").ToString, _
                                           p_drItem("Id").ToString, False).Rows
                     If drList("Value").ToString.Equals(strValue) Then
-                        blIsExsit = True
+                        blIsExist = True
                         Exit For
                     End If
                 Next
-                If Not blIsExsit Then
+                If Not blIsExist Then
                     addErrorMsg(r_strErrorMsg, "リストに存在しないデータです。")
                     blRet = False
                 End If
@@ -573,11 +573,11 @@ Public Class frmDictionaryImport
         ElseIf clsTableItem.isDecisionTree(p_drItem("Type").ToString()) Then
 
             ' The chain is built only up to this question's number (C7). Later questions are
-            ' judged separately through isDecTreeToManyAnswers.
-            Dim intStartBuildAnswerNo As Integer = CType(p_drConfigItem("C7"), Integer)
+            ' judged separately through isDecTreeTooManyAnswers.
+            Dim intBuildAnswerNo As Integer = CType(p_drConfigItem("C7"), Integer)
             Dim strAnswerValue As String = ""
             Dim blIsAnswered As Boolean
-            If buildDecTreeAnswerValue(p_drDictionary, p_drShapeConfigItems, p_drConfigItem, p_drItem("CustomDataName").ToString, strTrimValue, r_strErrorMsg, strAnswerValue, blIsAnswered, intStartBuildAnswerNo) Then
+            If buildDecTreeAnswerValue(p_drDictionary, p_drShapeConfigItems, p_drConfigItem, p_drItem("CustomDataName").ToString, strTrimValue, r_strErrorMsg, strAnswerValue, blIsAnswered, intBuildAnswerNo) Then
                 If blIsAnswered Then
                     Dim htQuestionOrder As New Hashtable
                     htQuestionOrder("ShapeId") = p_drItem("ShapeId").ToString
@@ -588,7 +588,7 @@ Public Class frmDictionaryImport
                     ' When the path up to here already ends at a final answer and this question is
                     ' blank, any answer in a later question of the same item is an error.
                     If isDecTreeAnswered(strAnswerValue, dtQuestionOrder) Then
-                        If isDecTreeToManyAnswers(CInt(p_drConfigItem("C7") + 1), p_drDictionary, p_drShapeConfigItems, p_drItem("CustomDataName").ToString) AndAlso _
+                        If isDecTreeTooManyAnswers(CInt(p_drConfigItem("C7") + 1), p_drDictionary, p_drShapeConfigItems, p_drItem("CustomDataName").ToString) AndAlso _
                             strAnswerValue <> createDecTreeLastAnswerValue(strAnswerValue) Then
                             addErrorMsg(r_strErrorMsg, CStr(Localize("DecisionTreeImportInvalidOrderErrorMsg")))
                             blRet = False
@@ -702,7 +702,7 @@ Public Class frmDictionaryImport
 
         Next
 
-        Dim blIsStart As Boolean = False
+        Dim blIsLimitReached As Boolean = False
         ' Questions are walked in number order. The chain starts with "1" only when question 1 is
         ' present, then appends each answer ("1" yes, "2" no, "" blank) up to and including
         ' p_intBuildAnswerNo; -1 builds the full chain. r_blIsAnswered is set by any non-empty
@@ -721,12 +721,12 @@ Public Class frmDictionaryImport
                 r_strAnswerValue = "1"
             End If
 
-            If Not blIsStart Then
+            If Not blIsLimitReached Then
                 r_strAnswerValue = r_strAnswerValue + "-" + strAnswer
             End If
 
             If intQsNo = p_intBuildAnswerNo Then
-                blIsStart = True
+                blIsLimitReached = True
             End If
         Next
 
@@ -785,7 +785,7 @@ Public Class frmDictionaryImport
     ''' True when any question of the item numbered p_intCheckStartAnswerNo or higher has a
     ''' non-empty cell.
     ''' </summary>
-    Private Function isDecTreeToManyAnswers(p_intCheckStartAnswerNo As Integer, p_drDictionary As DataRow, p_drShapeConfigItems As DataRow(), p_strCustomDataName As String) As Boolean
+    Private Function isDecTreeTooManyAnswers(p_intCheckStartAnswerNo As Integer, p_drDictionary As DataRow, p_drShapeConfigItems As DataRow(), p_strCustomDataName As String) As Boolean
         Dim intCustomRowId As Integer
         Dim strColName As String
 
