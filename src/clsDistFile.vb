@@ -175,9 +175,8 @@ Public Class clsDistFile
             Return False
         End Try
 
-        Dim l_blnRet As Boolean = True
         gLogger.WriteInfo4EndMethod()
-        Return l_blnRet
+        Return True
     End Function
 
     '現在のAdminKitConfigFolderフォルダ内容物から義務情報ファイルを生成
@@ -185,10 +184,9 @@ Public Class clsDistFile
         gLogger.WriteInfo4StartMethod()
         Dim l_blnRet As Boolean = False
 
-        Dim l_strCraetor As String = p_strCreator
+        Dim l_strCreator As String = p_strCreator
         Dim l_strComment As String = p_strComment
-        Dim l_dtNow As Date = Date.Now
-        Dim l_strCreateDate As String = l_dtNow.ToString("yyyyMMddHHmmss")
+        Dim l_strCreateDate As String = Date.Now.ToString("yyyyMMddHHmmss")
 
         '配布ファイル内の各フォルダ・ファイル群の有無を調要素を生成
         Dim l_strTemp As String
@@ -235,7 +233,7 @@ Public Class clsDistFile
             writer.WriteElementString(distributionInfo.VERSION_TAG, gSe.ProDMVersion)
             writer.WriteElementString(distributionInfo.PRODUCT_VERSION_TAG, gSe.ProductVersion)
             writer.WriteElementString(distributionInfo.CREATETIME_TAG, l_strCreateDate)
-            writer.WriteElementString(distributionInfo.CREATOR_TAG, l_strCraetor)
+            writer.WriteElementString(distributionInfo.CREATOR_TAG, l_strCreator)
             writer.WriteElementString(distributionInfo.COMMENT_TAG, l_strComment)
 
             'ConfigData
@@ -288,12 +286,11 @@ Public Class clsDistFile
 
             '読み取り専用は読み込み不可な為、一旦チェックを行う。
             If Not String.IsNullOrEmpty(l_strCollectionPath) AndAlso (File.GetAttributes(l_strCollectionPath) And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
-                Dim l_blnRO As Boolean = True
-                Return l_blnRO
+                Return True
             End If
 
             '読み込み可能なコレクションファイル
-            Dim l_strTempPath As String
+            Dim l_strSubjectPath As String
             Dim l_strColumn As String
             l_columnsOfEcf = Nothing
             ' Count must parse as an integer or CType throws. Subjects are the numbered keys 0 to
@@ -314,21 +311,20 @@ Public Class clsDistFile
             End If
 
             For l_intPointer As Integer = 0 To l_columnsOfEcf.Length - 1
-                l_strTempPath = getPrivateProfile(l_columnsOfEcf(l_intPointer), ecf.IGRAFX_ECF_SUBJECT_PATH, vbNullChar, l_strCollectionPath)
+                l_strSubjectPath = getPrivateProfile(l_columnsOfEcf(l_intPointer), ecf.IGRAFX_ECF_SUBJECT_PATH, vbNullChar, l_strCollectionPath)
                 ' Relative subject paths are resolved against the collection file's own folder,
                 ' the same rule galleryCopyToWork uses.
-                If Not Path.IsPathRooted(l_strTempPath) Then
-                    l_strTempPath = Path.Combine(New FileInfo(l_strCollectionPath).DirectoryName, l_strTempPath)
+                If Not Path.IsPathRooted(l_strSubjectPath) Then
+                    l_strSubjectPath = Path.Combine(New FileInfo(l_strCollectionPath).DirectoryName, l_strSubjectPath)
                 End If
 
-                If Not File.Exists(l_strTempPath) Then
+                If Not File.Exists(l_strSubjectPath) Then
                     Continue For
                 End If
 
                 '対象のファイルに読み取り専用が含まれている
-                If (File.GetAttributes(l_strTempPath) And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
-                    Dim l_blnRO As Boolean = True
-                    Return l_blnRO
+                If (File.GetAttributes(l_strSubjectPath) And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
+                    Return True
                 End If
             Next
         Next
@@ -394,7 +390,6 @@ Public Class clsDistFile
         Dim l_strcollectionFile As String
         Dim l_strDestFile As String
         Dim l_columnsOfEcf() As String
-        Dim l_subjectPathsOfEcf() As String
         Dim l_strFilePath As String
         Dim l_strColumn As String
         Dim l_intSubjectCount As Integer
@@ -463,7 +458,6 @@ Public Class clsDistFile
             End If
 
             For l_intPointer As Integer = 0 To l_columnsOfEcf.Length - 1
-                ReDim Preserve l_subjectPathsOfEcf(l_intPointer)
                 ' Keys are read from the copy in Gallery, but a relative Path is resolved against
                 ' the source collection's folder. The copy sits elsewhere, so resolving against it
                 ' would miss the subject.
@@ -642,8 +636,6 @@ Public Class clsDistFile
 
         Dim l_clsZipCtrl As New clsZipCtrl
 
-        Dim l_columns As New Dictionary(Of String, String)
-
         ' The info is extracted once and cached per instance. The first call wipes Work and
         ' unpacks the whole archive into it.
         If Me._distributionInfo Is Nothing Then
@@ -657,7 +649,6 @@ Public Class clsDistFile
             l_clsZipCtrl.FileName = Path.GetFileName(Me.GetDistributionFileFullPath)
             l_clsZipCtrl.ExtractPath = gSe.AdminKitWorkFolder
 
-            l_columns.Add(String.Format("ConfigData/{0}", distributionInfo.FILENAME), "dummy")
             l_clsZipCtrl.Extract()
 
             ' The path is ConfigData\distributionInfo.xml inside Work, the copy CopyToWork placed
@@ -675,27 +666,27 @@ Public Class clsDistFile
 
         Dim l_clsZipCtrl As New clsZipCtrl
 
-        Dim l_columns As New Dictionary(Of String, String)
-        Dim l_distributiFilePath As String
+        Dim l_dicFolder As New Dictionary(Of String, String)
+        Dim l_distributionFilePath As String
 
         Dim l_blnReturn As Boolean = False
 
         ' 取込処理
 
-        l_distributiFilePath = Me.GetDistributionFileFullPath
+        l_distributionFilePath = Me.GetDistributionFileFullPath
 
         ' Import runs only when no config file is open. Read-only flags are cleared first so the
         ' overwrite in CopyDirectory can replace those files.
         If CanLoad() Then
             omitReadOnly(gSe.AdminKitConfigFolder)
 
-            l_clsZipCtrl.CompressPath = Path.GetDirectoryName(l_distributiFilePath)
-            l_clsZipCtrl.FileName = Path.GetFileName(l_distributiFilePath)
+            l_clsZipCtrl.CompressPath = Path.GetDirectoryName(l_distributionFilePath)
+            l_clsZipCtrl.FileName = Path.GetFileName(l_distributionFilePath)
             l_clsZipCtrl.ExtractPath = gSe.AdminKitWorkFolder
 
             ' フォルダを指定して解凍
-            l_columns.Add("ConfigData", "")
-            l_clsZipCtrl.ExtractFolder(l_columns, True)
+            l_dicFolder.Add("ConfigData", "")
+            l_clsZipCtrl.ExtractFolder(l_dicFolder, True)
 
             ' 解凍されたConfigDataフォルダ直下の全てのファイルを、go-tsuho用ConfigデータディレクトリへCopy
             My.Computer.FileSystem.CopyDirectory(Path.Combine(gSe.AdminKitWorkFolder, "ConfigData"),
@@ -759,7 +750,7 @@ Public Class clsDistFile
 
         Dim l_clsZipCtrl As New clsZipCtrl
 
-        Dim l_columns As New Dictionary(Of String, String)
+        Dim l_dicFile As New Dictionary(Of String, String)
         Dim l_distributionFilePath As String
         Dim l_blnReturn As Boolean = False
         Dim l_strFileName As String
@@ -777,8 +768,8 @@ Public Class clsDistFile
 
             ' ファイルを指定して解凍
             If l_clsZipCtrl.existFileInArchive(p_strFileName) Then
-                l_columns.Add(p_strFileName, "")
-                l_clsZipCtrl.ExtractFile(l_columns, True)
+                l_dicFile.Add(p_strFileName, "")
+                l_clsZipCtrl.ExtractFile(l_dicFile, True)
 
                 ' The extracted file is looked up under ConfigData, so this assumes the archive
                 ' entry sits in that folder. Only its file name picks the target in the config

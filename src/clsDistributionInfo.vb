@@ -108,9 +108,9 @@ Public Class clsDistributionInfo
         gLogger.WriteInfo4StartMethod()
         Dim tmp_str_number As String = ""
         Dim tmp_i_ko As Integer
-        Dim tmp_str_serach As String = "0123456789"
+        Dim tmp_str_search As String = "0123456789"
         For tmp_i_ko = 0 To p_str_target.Length - 1
-            If tmp_str_serach.IndexOf(p_str_target.Chars(tmp_i_ko)) > -1 Then
+            If tmp_str_search.IndexOf(p_str_target.Chars(tmp_i_ko)) > -1 Then
                 tmp_str_number = tmp_str_number + p_str_target.Chars(tmp_i_ko)
             End If
         Next

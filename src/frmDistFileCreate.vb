@@ -123,7 +123,7 @@ Public Class frmDistFileCreate
         Dim oDistFile As New clsDistFile
 
         'DataGridViewのデータをTableへ
-        Dim dtTmp As DataTable = dgvCollection.DataSource      'コレクション
+        Dim dtCollection As DataTable = dgvCollection.DataSource      'コレクション
 
         Dim dtTemplate As DataTable = dgvTemplate.DataSource     'テンプレート
 
@@ -141,7 +141,7 @@ Public Class frmDistFileCreate
             '配布ファイル作成
             If Not oDistFile.CreateDistFile(txtCreator.Text,
                                        txtComment.Text,
-                                       txtSavePath.Text, dtTmp, dtTemplate) Then
+                                       txtSavePath.Text, dtCollection, dtTemplate) Then
                 ' If creation fails, the registry is left unchanged and the form stays open. The
                 ' Finally block still re-enables the form.
                 Exit Sub
@@ -207,7 +207,7 @@ Public Class frmDistFileCreate
         Dim drNew As DataRow
 
         'DataGridViewのデータをTableへ
-        Dim dtTmp As DataTable = dgvCollection.DataSource      'コレクション
+        Dim dtCollection As DataTable = dgvCollection.DataSource      'コレクション
 
         Try
             digOpenCollection.Filter = "コレクションファイル(*.ecf)|*.ecf"
@@ -217,16 +217,16 @@ Public Class frmDistFileCreate
             If dr = DialogResult.OK Or dr = DialogResult.Yes Then
                 ' Duplicates are judged by file name alone, so a file of the same name from a
                 ' different folder is refused.
-                If CheckFileName(digOpenCollection.FileName, dtTmp) = True Then
+                If CheckFileName(digOpenCollection.FileName, dtCollection) = True Then
 
                     '選択した情報を追加
-                    drNew = dtTmp.NewRow()
+                    drNew = dtCollection.NewRow()
 
                     ' Column names must match Column.FileName and Column.FilePath, which the grid
                     ' was built with.
-                    drNew.Item("FileName") = IO.Path.GetFileName(digOpenCollection.FileName).ToString
+                    drNew.Item("FileName") = IO.Path.GetFileName(digOpenCollection.FileName)
                     drNew.Item("FilePath") = digOpenCollection.FileName
-                    dtTmp.Rows.Add(drNew)
+                    dtCollection.Rows.Add(drNew)
                 Else
                     clsCommon.MsgBoxCmn(clsCommon.emMesKind.WARN, "既に追加されているコレクションに同一名称があるため追加できません。", Nothing)
                 End If
@@ -260,7 +260,7 @@ Public Class frmDistFileCreate
         Dim drNew As DataRow
 
         'DataGridViewのデータをTableへ
-        Dim dtTmp As DataTable = dgvTemplate.DataSource      'テンプレート
+        Dim dtTemplate As DataTable = dgvTemplate.DataSource      'テンプレート
 
         Try
             digOpenTemplate.Filter = "テンプレートファイル(*.igt)|*.igt"
@@ -268,14 +268,14 @@ Public Class frmDistFileCreate
             dr = digOpenTemplate.ShowDialog()
 
             If dr = DialogResult.OK Or dr = DialogResult.Yes Then
-                If CheckFileName(digOpenTemplate.FileName, dtTmp) = True Then
+                If CheckFileName(digOpenTemplate.FileName, dtTemplate) = True Then
 
                     '選択した情報を追加
-                    drNew = dtTmp.NewRow()
+                    drNew = dtTemplate.NewRow()
 
-                    drNew.Item("FileName") = IO.Path.GetFileName(digOpenTemplate.FileName).ToString
+                    drNew.Item("FileName") = IO.Path.GetFileName(digOpenTemplate.FileName)
                     drNew.Item("FilePath") = digOpenTemplate.FileName
-                    dtTmp.Rows.Add(drNew)
+                    dtTemplate.Rows.Add(drNew)
                 Else
                     clsCommon.MsgBoxCmn(clsCommon.emMesKind.WARN, "既に追加されているテンプレートに同一名称があるため追加できません。", Nothing)
                 End If
@@ -443,7 +443,7 @@ Public Class frmDistFileCreate
                 End If
 
                 ' The comparison ignores case, so ".IGB" is accepted.
-                If LCase(IO.Path.GetExtension(txtSavePath.Text)) <> LCase(".igb") Then
+                If LCase(IO.Path.GetExtension(txtSavePath.Text)) <> ".igb" Then
 
                     clsCommon.MsgBoxCmn(clsCommon.emMesKind.WARN, "配布ファイルには拡張子(.igb)のファイルを指定して下さい。", Nothing)
 

@@ -94,12 +94,10 @@ Public Class frmDistFileImport
 
 		Dim l_cls_distributionFile As clsDistFile
 		Dim l_verup As New clsVerUp
-		Dim l_blnResult As Boolean
+		Dim l_blnVerUp As Boolean
 
 		Try
 			Me.Enabled = False
-
-			Dim xmlALL As New System.Xml.XmlDocument
 
 			' The text "default", in any case, selects the configured default package instead of a
 			' path.
@@ -143,9 +141,9 @@ Public Class frmDistFileImport
 
 				Dim l_cls_distInfo As clsDistributionInfo = l_cls_distributionFile.GetDistributionInfo
 
-				' l_blnResult starts False and is read only at the version-up step, so
+				' l_blnVerUp starts False and is read only at the version-up step, so
 				' l_verup.main runs only when it is True after this check.
-				If l_verup.checkImportFile(l_cls_distInfo, l_blnResult) Then
+				If l_verup.checkImportFile(l_cls_distInfo, l_blnVerUp) Then
 
 					' 1.DB接続の破棄
 					gDa.Disconnect()
@@ -156,7 +154,7 @@ Public Class frmDistFileImport
 					' 2.配布ファイルの適用
 					If l_cls_distributionFile.Load Then
 
-						If l_blnResult Then l_verup.main(l_cls_distInfo)
+						If l_blnVerUp Then l_verup.main(l_cls_distInfo)
 
 						' These values are read back when the form loads, so the form shows the
 						' last imported package.
@@ -271,7 +269,7 @@ Public Class frmDistFileImport
 			End If
 
 			'フォルダ選択ダイアログ表示
-			If GetFoluderPath(l_str_gallery_savedir, l_str_template_savedir) Then
+			If GetFolderPath(l_str_gallery_savedir, l_str_template_savedir) Then
 
 				Try
 
@@ -314,14 +312,14 @@ Public Class frmDistFileImport
 	''' Returns True only with both save paths set to Gallery and Template under the chosen folder.
 	''' Cancel at either dialog returns False.
 	''' </summary>
-	Private Function GetFoluderPath(ByRef p_str_gallery_savepath As String, ByRef p_str_tmplate_savepath As String) As Boolean
+	Private Function GetFolderPath(ByRef p_str_gallery_savepath As String, ByRef p_str_template_savepath As String) As Boolean
 
 		gLogger.WriteInfo4StartMethod()
 
 		Dim l_fbd_selectdir As New FolderBrowserDialog
 
 		' Stays False unless a usable folder is chosen.
-		GetFoluderPath = False
+		GetFolderPath = False
 
 		Dim finished As Boolean = False
 
@@ -333,7 +331,7 @@ Public Class frmDistFileImport
 			While finished = False
 
 				If l_fbd_selectdir.ShowDialog(Me) <> DialogResult.OK Then
-					GetFoluderPath = False
+					GetFolderPath = False
 					l_fbd_selectdir.Dispose()
 					Exit Function
 				End If
@@ -343,20 +341,20 @@ Public Class frmDistFileImport
 				' repeats until a free folder is chosen or the user cancels.
 				If IO.Directory.Exists(IO.Path.Combine(.SelectedPath, "Gallery")) Or IO.Directory.Exists(IO.Path.Combine(.SelectedPath, "Template")) Then
 					If MsgBox("指定されたフォルダに同盟フォルダ（Gallery、Template）が存在しているため" & vbNewLine & "保存できません。別の保存先フォルダを指定してください。", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
-						GetFoluderPath = False
+						GetFolderPath = False
 						l_fbd_selectdir.Dispose()
 						Exit Function
 					End If
 				Else
 					p_str_gallery_savepath = IO.Path.Combine(.SelectedPath, "Gallery")
-					p_str_tmplate_savepath = IO.Path.Combine(.SelectedPath, "Template")
+					p_str_template_savepath = IO.Path.Combine(.SelectedPath, "Template")
 					finished = True
 				End If
 			End While
 		End With
 		l_fbd_selectdir.Dispose()
 
-		GetFoluderPath = True
+		GetFolderPath = True
 		gLogger.WriteInfo4EndMethod()
 	End Function
 
