@@ -156,15 +156,15 @@ Public Class clsCustomData
         ' The string is compared with numeric cases, so it is converted to a number first: "16"
         ' and " 16" both match, and a non-numeric string raises InvalidCastException.
         Select Case p_strItemType
-            Case 16
+            Case clsTableItem.ItemType.TYPE_PROCESS_INFO_ID
                 r_strResult = F_PREFIX_PROCESSINFO_ID
-            Case 17
+            Case clsTableItem.ItemType.TYPE_PROCESS_INFO_NAME
                 r_strResult = F_PREFIX_PROCESSINFO_NAME
-            Case 100
+            Case clsTableItem.ItemType.TYPE_EXT_DECISION_TREE
                 r_strResult = F_PREFIX_DECISION_TREE
-            Case 101
+            Case clsTableItem.ItemType.TYPE_EXT_AUTO_COMPUTE
                 r_strResult = F_PREFIX_AUTO_COMPUTE
-            Case 102
+            Case clsTableItem.ItemType.TYPE_EXT_CROSSMATRIX
                 r_strResult = F_PREFIX_CROSSMATRIX
             Case Else
                 r_strResult = F_PREFIX_USERDEFINE
@@ -195,25 +195,25 @@ Public Class clsCustomData
     ''' <summary>
     ''' 引数で指定されたインデックスの対象管理図カスタムデータ名を返します
     ''' </summary>
-    ''' <param name="p_intIndex">インデックス</param>
+    ''' <param name="p_strIndex">インデックス</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function getTargetRiskDiagramIDCustomDataName(p_intIndex As String) As String
+    Public Shared Function getTargetRiskDiagramIDCustomDataName(p_strIndex As String) As String
         ' The index arrives as text and is converted to a number before 1 is added, so names are
         ' numbered from 1: index "0" gives "bp_trFlow1", and non-numeric text raises
         ' InvalidCastException.
-        Return Item.F_CUSTOMDATANAME_TARGETRISK_DIAGRAM_ID & (p_intIndex + 1)
+        Return Item.F_CUSTOMDATANAME_TARGETRISK_DIAGRAM_ID & (p_strIndex + 1)
     End Function
     ''' <summary>
     ''' 引数で指定されたインデックスの対象管理オブジェクトカスタムデータ名を返します
     ''' </summary>
-    ''' <param name="p_intIndex">インデックス</param>
+    ''' <param name="p_strIndex">インデックス</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function getTargetRiskObjectIDCustomDataName(p_intIndex As String) As String
+    Public Shared Function getTargetRiskObjectIDCustomDataName(p_strIndex As String) As String
         ' Same numbering as the diagram ID name: index "2" gives "bp_trRisk3", so the two names
         ' with the same index belong together.
-        Return Item.F_CUSTOMDATANAME_TARGETRISK_OBJECTID & (p_intIndex + 1)
+        Return Item.F_CUSTOMDATANAME_TARGETRISK_OBJECTID & (p_strIndex + 1)
     End Function
     '***********************************************
     '*   オブジェクトのカスタムデータ

@@ -55,12 +55,12 @@ Public Class frmMainMenu
                 Case LCase("cmdReportRayOut")
                     ' Kind 1 opens the report file selection for layout, and kind 2 for output
                     ' settings.
-                    intReportKind = 1
+                    intReportKind = frmSelectReportFile.Mode.Layout
 
                     objFrm = New ProDMAdminkit.frmSelectReportFile(intReportKind)
 
                 Case LCase("cmdReportOutputSetting")
-                    intReportKind = 2
+                    intReportKind = frmSelectReportFile.Mode.OutputSetting
 
                     objFrm = New ProDMAdminkit.frmSelectReportFile(intReportKind)
 
@@ -96,7 +96,7 @@ Public Class frmMainMenu
         mdlMain.gLogger.WriteInfo4EndMethod()
     End Sub
 
-    Private Sub cmdSwithTestMode_Click(sender As Object, e As EventArgs) Handles cmdSwitchTestMode.Click
+    Private Sub cmdSwitchTestMode_Click(sender As Object, e As EventArgs) Handles cmdSwitchTestMode.Click
         mdlMain.gLogger.WriteInfo4StartMethod()
         Dim strFolder As String
 

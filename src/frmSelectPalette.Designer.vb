@@ -26,7 +26,7 @@ Partial Class frmSelectPalette
         Me.lblDiagramType = New System.Windows.Forms.Label()
         Me.lblPalette = New System.Windows.Forms.Label()
         Me.cmbDiagramType = New System.Windows.Forms.ComboBox()
-        Me.txtPaleltteName = New System.Windows.Forms.TextBox()
+        Me.txtPaletteName = New System.Windows.Forms.TextBox()
         Me.cmdCancel = New ProDMCommonAddin.cmpButtonCancel()
         Me.SuspendLayout()
         '
@@ -80,13 +80,13 @@ Partial Class frmSelectPalette
         Me.cmbDiagramType.Size = New System.Drawing.Size(203, 20)
         Me.cmbDiagramType.TabIndex = 1
         '
-        'txtPaleltteName
+        'txtPaletteName
         '
-        Me.txtPaleltteName.Location = New System.Drawing.Point(82, 38)
-        Me.txtPaleltteName.MaxLength = 50
-        Me.txtPaleltteName.Name = "txtPaleltteName"
-        Me.txtPaleltteName.Size = New System.Drawing.Size(203, 19)
-        Me.txtPaleltteName.TabIndex = 3
+        Me.txtPaletteName.Location = New System.Drawing.Point(82, 38)
+        Me.txtPaletteName.MaxLength = 50
+        Me.txtPaletteName.Name = "txtPaletteName"
+        Me.txtPaletteName.Size = New System.Drawing.Size(203, 19)
+        Me.txtPaletteName.TabIndex = 3
         '
         'cmdCancel
         '
@@ -106,7 +106,7 @@ Partial Class frmSelectPalette
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(314, 119)
         Me.Controls.Add(Me.cmdCancel)
-        Me.Controls.Add(Me.txtPaleltteName)
+        Me.Controls.Add(Me.txtPaletteName)
         Me.Controls.Add(Me.cmbDiagramType)
         Me.Controls.Add(Me.lblPalette)
         Me.Controls.Add(Me.lblDiagramType)
@@ -123,6 +123,6 @@ Partial Class frmSelectPalette
     Friend WithEvents lblDiagramType As System.Windows.Forms.Label
     Friend WithEvents lblPalette As System.Windows.Forms.Label
     Friend WithEvents cmbDiagramType As System.Windows.Forms.ComboBox
-    Friend WithEvents txtPaleltteName As System.Windows.Forms.TextBox
+    Friend WithEvents txtPaletteName As System.Windows.Forms.TextBox
     Friend WithEvents cmdCancel As ProDMCommonAddin.cmpButtonCancel
 End Class

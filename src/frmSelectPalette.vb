@@ -15,7 +15,7 @@ Public Class frmSelectPalette
         Dim DiagramType As DataTable = CType(cmbDiagramType.DataSource, BindingSource).DataSource
         ' Assumes the diagram type query returns at least one row.
         cmbDiagramType.SelectedValue = DiagramType.Rows(0).Item("Id")
-        txtPaleltteName.Text = DiagramType.Rows(0).Item("DefaultPalette")
+        txtPaletteName.Text = DiagramType.Rows(0).Item("DefaultPalette")
     End Sub
 
     Private Sub setDiagramTypeFiles()
@@ -33,12 +33,12 @@ Public Class frmSelectPalette
     ''' Handles SelectionChangeCommitted, so only a user's pick refreshes the palette text, not the
     ''' SelectedValue assignments in init or after saving.
     ''' </summary>
-    Private Sub cmbDiagramType_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDiagramType.SelectionChangeCommitted
+    Private Sub cmbDiagramType_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDiagramType.SelectionChangeCommitted
         Dim DiagramType As DataTable = CType(cmbDiagramType.DataSource, BindingSource).DataSource
         Dim row() As DataRow
         row = DiagramType.Select("Id=" & cmbDiagramType.SelectedValue.ToString)
         If row.Count > 0 Then
-            txtPaleltteName.Text = row(0).Item("DefaultPalette")
+            txtPaletteName.Text = row(0).Item("DefaultPalette")
         End If
     End Sub
 
@@ -48,7 +48,7 @@ Public Class frmSelectPalette
         row = DiagramType.Select("Id=" & cmbDiagramType.SelectedValue.ToString)
         If row.Count > 0 Then
             ' Only fills the text box; nothing is stored until OK.
-            txtPaleltteName.Text = row(0).Item("SystemDefaultPalette")
+            txtPaletteName.Text = row(0).Item("SystemDefaultPalette")
         End If
     End Sub
 
@@ -57,11 +57,11 @@ Public Class frmSelectPalette
 
         ' An empty name skips InputCheck and is saved as an empty default; any other text must
         ' pass InputCheck first.
-        If Me.txtPaleltteName.Text = "" OrElse InputCheck() Then
+        If Me.txtPaletteName.Text = "" OrElse InputCheck() Then
             SelectPaletteData = New Hashtable
             SelectPaletteData("Id") = cmbDiagramType.SelectedValue.ToString
-            SelectPaletteData("Name") = cmbDiagramType.Text.ToString
-            SelectPaletteData("DefaultPalette") = txtPaleltteName.Text
+            SelectPaletteData("Name") = cmbDiagramType.Text
+            SelectPaletteData("DefaultPalette") = txtPaletteName.Text
 
             Try
                 gDa.BeginTransaction()
@@ -75,7 +75,7 @@ Public Class frmSelectPalette
                 setDiagramTypeFiles()
                 cmbDiagramType.SelectedValue = sVal
 
-                clsCommon.MsgBoxCmn(clsCommon.emMesKind.Info, lblDiagramType.Text.ToString & vbTab & ":　" & cmbDiagramType.Text.ToString & vbCrLf & lblPalette.Text.ToString & vbTab & ":　" & txtPaleltteName.Text & vbCrLf & vbCrLf & Me.Text.ToString & "を設定しました。", Nothing)
+                clsCommon.MsgBoxCmn(clsCommon.emMesKind.Info, lblDiagramType.Text & vbTab & ":　" & cmbDiagramType.Text & vbCrLf & lblPalette.Text & vbTab & ":　" & txtPaletteName.Text & vbCrLf & vbCrLf & Me.Text & "を設定しました。", Nothing)
 
                 Me.Close()
             Catch ex As Exception
@@ -94,7 +94,7 @@ Public Class frmSelectPalette
 
         ' "ECF1.SBJ1" gives two parts and passes the count check; "A.B.C" gives three and is
         ' rejected.
-        Dim pArray() As String = Split(Me.txtPaleltteName.Text, ".")
+        Dim pArray() As String = Split(Me.txtPaletteName.Text, ".")
 
         InputCheck = False
         If pArray.Length <> 2 Then

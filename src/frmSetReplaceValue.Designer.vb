@@ -25,32 +25,32 @@ Partial Class frmSetReplaceValue
         Me.components = New System.ComponentModel.Container()
         Dim DataGridViewCellStyle39 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle40 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
-        Me.dgvRelpaceValueList = New ProDMCommonAddin.cmpDataGridView4List()
+        Me.dgvReplaceValueList = New ProDMCommonAddin.cmpDataGridView4List()
         Me.cmsConfigItem = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.tsmAddList = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmDeleteList = New System.Windows.Forms.ToolStripMenuItem()
         Me.cmdOK = New System.Windows.Forms.Button()
         Me.cmdCancel = New ProDMAdminkit.cmpButtonCancel()
-        CType(Me.dgvRelpaceValueList, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dgvReplaceValueList, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.cmsConfigItem.SuspendLayout()
         Me.SuspendLayout()
         '
-        'dgvRelpaceValueList
+        'dgvReplaceValueList
         '
-        Me.dgvRelpaceValueList.AllowUserToAddRows = False
-        Me.dgvRelpaceValueList.AllowUserToDeleteRows = False
-        Me.dgvRelpaceValueList.AllowUserToResizeRows = False
-        Me.dgvRelpaceValueList.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.dgvReplaceValueList.AllowUserToAddRows = False
+        Me.dgvReplaceValueList.AllowUserToDeleteRows = False
+        Me.dgvReplaceValueList.AllowUserToResizeRows = False
+        Me.dgvReplaceValueList.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        Me.dgvRelpaceValueList.ColDataAlign = Nothing
-        Me.dgvRelpaceValueList.ColDataRowHeaderToolHeader = Nothing
-        Me.dgvRelpaceValueList.ColDataType = Nothing
-        Me.dgvRelpaceValueList.ColHeader = Nothing
-        Me.dgvRelpaceValueList.ColLength = Nothing
-        Me.dgvRelpaceValueList.ColMaxlength = Nothing
-        Me.dgvRelpaceValueList.ColName = Nothing
-        Me.dgvRelpaceValueList.ColReadOnly = Nothing
+        Me.dgvReplaceValueList.ColDataAlign = Nothing
+        Me.dgvReplaceValueList.ColDataRowHeaderToolHeader = Nothing
+        Me.dgvReplaceValueList.ColDataType = Nothing
+        Me.dgvReplaceValueList.ColHeader = Nothing
+        Me.dgvReplaceValueList.ColLength = Nothing
+        Me.dgvReplaceValueList.ColMaxlength = Nothing
+        Me.dgvReplaceValueList.ColName = Nothing
+        Me.dgvReplaceValueList.ColReadOnly = Nothing
         DataGridViewCellStyle39.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle39.BackColor = System.Drawing.SystemColors.Control
         DataGridViewCellStyle39.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
@@ -58,10 +58,10 @@ Partial Class frmSetReplaceValue
         DataGridViewCellStyle39.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle39.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle39.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.dgvRelpaceValueList.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle39
-        Me.dgvRelpaceValueList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.dgvRelpaceValueList.ColVisible = Nothing
-        Me.dgvRelpaceValueList.ContextMenuStrip = Me.cmsConfigItem
+        Me.dgvReplaceValueList.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle39
+        Me.dgvReplaceValueList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvReplaceValueList.ColVisible = Nothing
+        Me.dgvReplaceValueList.ContextMenuStrip = Me.cmsConfigItem
         DataGridViewCellStyle40.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle40.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle40.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
@@ -69,18 +69,18 @@ Partial Class frmSetReplaceValue
         DataGridViewCellStyle40.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(184, Byte), Integer), CType(CType(204, Byte), Integer), CType(CType(228, Byte), Integer))
         DataGridViewCellStyle40.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle40.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
-        Me.dgvRelpaceValueList.DefaultCellStyle = DataGridViewCellStyle40
-        Me.dgvRelpaceValueList.dsBindingSource = Nothing
-        Me.dgvRelpaceValueList.dtTable = Nothing
-        Me.dgvRelpaceValueList.Location = New System.Drawing.Point(12, 12)
-        Me.dgvRelpaceValueList.MultiSelect = False
-        Me.dgvRelpaceValueList.Name = "dgvRelpaceValueList"
-        Me.dgvRelpaceValueList.ReadOnly = True
-        Me.dgvRelpaceValueList.RowHeadersVisible = False
-        Me.dgvRelpaceValueList.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.dgvRelpaceValueList.Size = New System.Drawing.Size(378, 197)
-        Me.dgvRelpaceValueList.StandardTab = True
-        Me.dgvRelpaceValueList.TabIndex = 0
+        Me.dgvReplaceValueList.DefaultCellStyle = DataGridViewCellStyle40
+        Me.dgvReplaceValueList.dsBindingSource = Nothing
+        Me.dgvReplaceValueList.dtTable = Nothing
+        Me.dgvReplaceValueList.Location = New System.Drawing.Point(12, 12)
+        Me.dgvReplaceValueList.MultiSelect = False
+        Me.dgvReplaceValueList.Name = "dgvReplaceValueList"
+        Me.dgvReplaceValueList.ReadOnly = True
+        Me.dgvReplaceValueList.RowHeadersVisible = False
+        Me.dgvReplaceValueList.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.dgvReplaceValueList.Size = New System.Drawing.Size(378, 197)
+        Me.dgvReplaceValueList.StandardTab = True
+        Me.dgvReplaceValueList.TabIndex = 0
         '
         'cmsConfigItem
         '
@@ -127,16 +127,16 @@ Partial Class frmSetReplaceValue
         Me.ClientSize = New System.Drawing.Size(402, 261)
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.cmdOK)
-        Me.Controls.Add(Me.dgvRelpaceValueList)
+        Me.Controls.Add(Me.dgvReplaceValueList)
         Me.Name = "frmSetReplaceValue"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "置換設定"
-        CType(Me.dgvRelpaceValueList, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dgvReplaceValueList, System.ComponentModel.ISupportInitialize).EndInit()
         Me.cmsConfigItem.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents dgvRelpaceValueList As ProDMCommonAddin.cmpDataGridView4List
+    Friend WithEvents dgvReplaceValueList As ProDMCommonAddin.cmpDataGridView4List
     Friend WithEvents cmdOK As System.Windows.Forms.Button
     Friend WithEvents cmdCancel As ProDMAdminkit.cmpButtonCancel
     Friend WithEvents cmsConfigItem As System.Windows.Forms.ContextMenuStrip

@@ -12,12 +12,12 @@ Public Class frmSetReplaceValue
     ''' </summary>
     Public Class Column
         Public Const colReplaceText As String = "ReplaceText"
-        Public Const colRelpaceValue As String = "RelpaceValue"
+        Public Const colReplaceValue As String = "RelpaceValue"
         Public Const colReplaceVariable As String = "ReplaceVariable"
     End Class
 
 
-    Private m_strComfirm As String
+    Private m_strConfirm As String
     Private m_strCustomData As String
     Private m_dtVariousSetting As DataTable
     Private m_dtGroupItem As DataTable
@@ -37,8 +37,8 @@ Public Class frmSetReplaceValue
     Private Sub subInit()
         gLogger.WriteInfo4StartMethod()
         getVariousData()
-        getGroupIemData()
-        getGroupIemListData()
+        getGroupItemData()
+        getGroupItemListData()
 
         ' Without group items or report settings there is nothing to choose from, so OK stays
         ' disabled and nothing can be returned.
@@ -56,7 +56,7 @@ Public Class frmSetReplaceValue
         Dim dataGridviewColumnVisible() As Boolean
         Dim dataGridviewColDataAlign() As DataGridViewContentAlignment
         Dim dataGridviewToolTipText() As String
-        Dim dataGridviewColMaxLengh() As Integer
+        Dim dataGridviewColMaxLength() As Integer
 
         gLogger.WriteInfo4StartMethod()
         '一覧表示
@@ -67,7 +67,7 @@ Public Class frmSetReplaceValue
         dataGridviewColumnLength = {200, 50, 100}
         dataGridviewCellReadOnly = {False, False, False}
         dataGridviewColumnName = {Column.colReplaceText,
-                                  Column.colRelpaceValue,
+                                  Column.colReplaceValue,
                                   Column.colReplaceVariable}
         dataGridviewColumnDataType = {GetType(String),
                                       GetType(String),
@@ -79,20 +79,20 @@ Public Class frmSetReplaceValue
         dataGridviewToolTipText = {"",
                                    "",
                                    ""}
-        dataGridviewColMaxLengh = {200, 0, 200}
+        dataGridviewColMaxLength = {200, 0, 200}
 
-        dgvRelpaceValueList.ColHeader = DataGridviewViewName
-        dgvRelpaceValueList.ColLength = dataGridviewColumnLength
-        dgvRelpaceValueList.ColReadOnly = dataGridviewCellReadOnly
-        dgvRelpaceValueList.ColName = dataGridviewColumnName
-        dgvRelpaceValueList.ColVisible = dataGridviewColumnVisible
-        dgvRelpaceValueList.ColDataAlign = dataGridviewColDataAlign
-        dgvRelpaceValueList.ColMaxlength = dataGridviewColMaxLengh
+        dgvReplaceValueList.ColHeader = DataGridviewViewName
+        dgvReplaceValueList.ColLength = dataGridviewColumnLength
+        dgvReplaceValueList.ColReadOnly = dataGridviewCellReadOnly
+        dgvReplaceValueList.ColName = dataGridviewColumnName
+        dgvReplaceValueList.ColVisible = dataGridviewColumnVisible
+        dgvReplaceValueList.ColDataAlign = dataGridviewColDataAlign
+        dgvReplaceValueList.ColMaxlength = dataGridviewColMaxLength
 
-        dgvRelpaceValueList.Visible = True
-        dgvRelpaceValueList.SelectionMode = DataGridViewSelectionMode.CellSelect
-        dgvRelpaceValueList.SetInitGrid()
-        AddHandler CType(dgvRelpaceValueList.DataSource, DataTable).ColumnChanging, AddressOf dtRelpaceValueList_ColumnChanging
+        dgvReplaceValueList.Visible = True
+        dgvReplaceValueList.SelectionMode = DataGridViewSelectionMode.CellSelect
+        dgvReplaceValueList.SetInitGrid()
+        AddHandler CType(dgvReplaceValueList.DataSource, DataTable).ColumnChanging, AddressOf dtReplaceValueList_ColumnChanging
 
 
         ' The variable combo is inserted first and the item combo second. Each insert shifts the
@@ -133,7 +133,7 @@ Public Class frmSetReplaceValue
         strReplaceValue = paraReplaceValue
         strReplaceValues = paraReplaceValue.Split(",")
 
-        dt = dgvRelpaceValueList.DataSource
+        dt = dgvReplaceValueList.DataSource
 
         ' This reads the format that cmdOK writes. For example, "A=%X%,B=%Y%" gives the rows (A,
         ' X) and (B, Y). Empty pieces, such as an empty paraReplaceValue or a trailing comma, are
@@ -154,10 +154,10 @@ Public Class frmSetReplaceValue
 
         ' SelectedRows is filled only in a row-select mode. tsmDeleteList_Click relies on this
         ' switch from the CellSelect mode set in SetInitGrid.
-        dgvRelpaceValueList.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-        dgvRelpaceValueList.ReadOnly = False
-        dgvRelpaceValueList.ColReadOnly(0) = False
-        dgvRelpaceValueList.Columns(0).ReadOnly = False
+        dgvReplaceValueList.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+        dgvReplaceValueList.ReadOnly = False
+        dgvReplaceValueList.ColReadOnly(0) = False
+        dgvReplaceValueList.Columns(0).ReadOnly = False
 
         gLogger.WriteInfo4EndMethod()
     End Sub
@@ -178,7 +178,7 @@ Public Class frmSetReplaceValue
 
     End Sub
 
-    Private Sub getGroupIemData()
+    Private Sub getGroupItemData()
         Dim hashParam As Hashtable
         Dim dt As DataTable
 
@@ -204,7 +204,7 @@ Public Class frmSetReplaceValue
 
     End Sub
 
-    Private Sub getGroupIemListData()
+    Private Sub getGroupItemListData()
         Dim hashParam As Hashtable
         Dim lngItemId As Long
 
@@ -237,8 +237,8 @@ Public Class frmSetReplaceValue
         ' does. Single quotes are doubled so the value stays one literal in the filter expression.
         dt = New DataView(m_dtVariousSetting, "SubCode Like '" & Replace(paraVarious, "'", "''") & "%'", "", DataViewRowState.CurrentRows).ToTable()
 
-        objDataGridView = dgvRelpaceValueList
-        objColumn = dgvRelpaceValueList.Columns("ReplaceVariable")
+        objDataGridView = dgvReplaceValueList
+        objColumn = dgvReplaceValueList.Columns("ReplaceVariable")
 
         Try
             ' 新しい列を作成
@@ -275,8 +275,8 @@ Public Class frmSetReplaceValue
         dt = m_dtGroupItemList
         ' The combo both stores and shows the item's Value, so the saved text is the displayed
         ' text.
-        objDataGridView = dgvRelpaceValueList
-        objColumn = dgvRelpaceValueList.Columns("ReplaceText")
+        objDataGridView = dgvReplaceValueList
+        objColumn = dgvReplaceValueList.Columns("ReplaceText")
 
         Try
             ' 新しい列を作成
@@ -313,7 +313,7 @@ Public Class frmSetReplaceValue
     ''' <summary>
     ''' 変更した値を即DataTableに反映するため
     ''' </summary>
-    Private Sub dgvRelpaceValueList_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvRelpaceValueList.CurrentCellDirtyStateChanged
+    Private Sub dgvReplaceValueList_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvReplaceValueList.CurrentCellDirtyStateChanged
         Dim objDataGrid As DataGridView
 
         objDataGrid = CType(sender, DataGridView)
@@ -321,9 +321,9 @@ Public Class frmSetReplaceValue
             ' Column indexes shift as the two combo columns are inserted, so this fixed index 3 (the
             ' variable combo) depends on the insert order in SetInitGrid. Committing at once pushes
             ' a combo pick into the DataTable before the cell loses focus.
-            If dgvRelpaceValueList.CurrentCellAddress.X = 3 AndAlso dgvRelpaceValueList.IsCurrentCellDirty Then
+            If dgvReplaceValueList.CurrentCellAddress.X = 3 AndAlso dgvReplaceValueList.IsCurrentCellDirty Then
                 '変更をコミットする
-                dgvRelpaceValueList.CommitEdit(DataGridViewDataErrorContexts.Commit)
+                dgvReplaceValueList.CommitEdit(DataGridViewDataErrorContexts.Commit)
             End If
         End With
 
@@ -332,7 +332,7 @@ Public Class frmSetReplaceValue
     ''' <summary>
     ''' 置換変数は SubCode で持つ（選んだ表示名 Value で渡されたときは、その設定の SubCode にする）
     ''' </summary>
-    Private Sub dtRelpaceValueList_ColumnChanging(sender As Object, e As DataColumnChangeEventArgs)
+    Private Sub dtReplaceValueList_ColumnChanging(sender As Object, e As DataColumnChangeEventArgs)
         If e.Column.ColumnName <> Column.colReplaceVariable Then Exit Sub
         Dim drSetting() As DataRow = m_dtVariousSetting.Select("SubCode Like '" & Replace(paraVarious, "'", "''") & "%' AND Value = '" & Replace(e.ProposedValue & "", "'", "''") & "'")
         If drSetting.Length > 0 Then e.ProposedValue = drSetting(0)("SubCode")
@@ -341,8 +341,8 @@ Public Class frmSetReplaceValue
     ''' <summary>
     ''' 置換変数の一覧には SubCode ではなく、その設定の表示名 Value を表示する
     ''' </summary>
-    Private Sub dgvRelpaceValueList_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgvRelpaceValueList.CellFormatting
-        If dgvRelpaceValueList.Columns(e.ColumnIndex).DataPropertyName <> Column.colReplaceVariable Then Exit Sub
+    Private Sub dgvReplaceValueList_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgvReplaceValueList.CellFormatting
+        If dgvReplaceValueList.Columns(e.ColumnIndex).DataPropertyName <> Column.colReplaceVariable Then Exit Sub
         Dim drSetting() As DataRow = m_dtVariousSetting.Select("SubCode = '" & Replace(e.Value & "", "'", "''") & "'")
         If drSetting.Length > 0 Then
             e.Value = drSetting(0)("Value")
@@ -353,23 +353,23 @@ Public Class frmSetReplaceValue
     ''' <summary>
     ''' 編集を始めたコンボには、その行の選択を表示する
     ''' </summary>
-    Private Sub dgvRelpaceValueList_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgvRelpaceValueList.EditingControlShowing
-        If TypeOf e.Control Is ComboBox AndAlso Not IsDBNull(dgvRelpaceValueList.CurrentCell.Value) Then
-            CType(e.Control, ComboBox).SelectedValue = dgvRelpaceValueList.CurrentCell.Value
+    Private Sub dgvReplaceValueList_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgvReplaceValueList.EditingControlShowing
+        If TypeOf e.Control Is ComboBox AndAlso Not IsDBNull(dgvReplaceValueList.CurrentCell.Value) Then
+            CType(e.Control, ComboBox).SelectedValue = dgvReplaceValueList.CurrentCell.Value
         End If
     End Sub
 
     Private Sub tsmAddList_Click(sender As Object, e As EventArgs) Handles tsmAddList.Click
         Dim dt As DataTable
         Dim dr As DataRow
-        dt = dgvRelpaceValueList.DataSource
+        dt = dgvReplaceValueList.DataSource
 
         ' A blank row is added only when the grid is empty or the last row has some value. This
         ' stops blank rows from piling up. A new DataRow holds DBNull, and its ToString gives "",
         ' so a blank row fails both tests.
-        If dgvRelpaceValueList.Rows.Count <= 0 OrElse
-            dgvRelpaceValueList.Rows(dgvRelpaceValueList.Rows.Count - 1).Cells(dgvRelpaceValueList.Columns("ReplaceText").Index).Value.ToString <> "" OrElse
-            dgvRelpaceValueList.Rows(dgvRelpaceValueList.Rows.Count - 1).Cells(dgvRelpaceValueList.Columns("ReplaceVariable").Index).Value.ToString <> "" Then
+        If dgvReplaceValueList.Rows.Count <= 0 OrElse
+            dgvReplaceValueList.Rows(dgvReplaceValueList.Rows.Count - 1).Cells(dgvReplaceValueList.Columns("ReplaceText").Index).Value.ToString <> "" OrElse
+            dgvReplaceValueList.Rows(dgvReplaceValueList.Rows.Count - 1).Cells(dgvReplaceValueList.Columns("ReplaceVariable").Index).Value.ToString <> "" Then
 
             dr = dt.NewRow()
             dt.Rows.Add(dr)
@@ -381,35 +381,35 @@ Public Class frmSetReplaceValue
     Private Sub tsmDeleteList_Click(sender As Object, e As EventArgs) Handles tsmDeleteList.Click
         Dim rowSelection As DataGridViewRow
         Dim dt As DataTable
-        For Each rowSelection In dgvRelpaceValueList.SelectedRows
-            dgvRelpaceValueList.Rows.Remove(rowSelection)
+        For Each rowSelection In dgvReplaceValueList.SelectedRows
+            dgvReplaceValueList.Rows.Remove(rowSelection)
         Next
     End Sub
 
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         Dim dt As DataTable
         Dim strReplaceValue As String
-        Dim lngCntRow As Integer
+        Dim intCntRow As Integer
 
 
-        dt = dgvRelpaceValueList.DataSource
+        dt = dgvReplaceValueList.DataSource
 
         strReplaceValue = ""
 
         If InputCheck() Then
             strReplaceValue = ""
 
-            For lngCntRow = 0 To dgvRelpaceValueList.Rows.Count - 1
+            For intCntRow = 0 To dgvReplaceValueList.Rows.Count - 1
 
                 ' A comma goes only between entries. For example, rows (A, X) and (B, Y) give
                 ' "A=%X%,B=%Y%", which SetRowData can read back.
                 If strReplaceValue <> "" Then strReplaceValue &= ","
 
                 '置換前文字
-                strReplaceValue &= dgvRelpaceValueList.Rows(lngCntRow).Cells("ReplaceText").Value.ToString & "="
+                strReplaceValue &= dgvReplaceValueList.Rows(intCntRow).Cells("ReplaceText").Value.ToString & "="
                 '置換後文字
                 strReplaceValue &= "%"
-                strReplaceValue &= dgvRelpaceValueList.Rows(lngCntRow).Cells("ReplaceVariable").Value.ToString & ""
+                strReplaceValue &= dgvReplaceValueList.Rows(intCntRow).Cells("ReplaceVariable").Value.ToString & ""
                 strReplaceValue &= "%"
             Next
 
@@ -427,38 +427,38 @@ Public Class frmSetReplaceValue
     ''' </summary>
     Private Function InputCheck() As Boolean
         Dim dt As DataTable
-        Dim lngCntRow As Integer
-        Dim lngCnt As Integer
+        Dim intCntRow As Integer
+        Dim intCnt As Integer
         Dim blnCheck As Boolean
 
-        dt = dgvRelpaceValueList.DataSource
+        dt = dgvReplaceValueList.DataSource
 
         blnCheck = False
 
 
-        If dgvRelpaceValueList.Rows.Count = 0 Then
+        If dgvReplaceValueList.Rows.Count = 0 Then
             MessageBox.Show(Localize.Item("dgvRelplaceValue") & "が未入力です", "入力エラー")
             Exit Function
         Else
-            For lngCntRow = 0 To dgvRelpaceValueList.Rows.Count - 1
+            For intCntRow = 0 To dgvReplaceValueList.Rows.Count - 1
 
                 '置換前文字
-                If dgvRelpaceValueList.Rows(lngCntRow).Cells("ReplaceText").Value.ToString = "" Then
-                    MessageBox.Show((lngCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceText") & "が未入力です", "入力エラー")
+                If dgvReplaceValueList.Rows(intCntRow).Cells("ReplaceText").Value.ToString = "" Then
+                    MessageBox.Show((intCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceText") & "が未入力です", "入力エラー")
                     Exit Function
                 End If
-                If dgvRelpaceValueList.Rows(lngCntRow).Cells("ReplaceVariable").Value.ToString = "" Then
-                    MessageBox.Show((lngCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceVariable") & "が未入力です", "入力エラー")
+                If dgvReplaceValueList.Rows(intCntRow).Cells("ReplaceVariable").Value.ToString = "" Then
+                    MessageBox.Show((intCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceVariable") & "が未入力です", "入力エラー")
                     Exit Function
                 End If
 
                 ' Each row is compared only with the rows after it, so the message names the
                 ' earlier row of a duplicate pair. A repeated text is always an error.
-                For lngCnt = lngCntRow + 1 To dgvRelpaceValueList.Rows.Count - 1
+                For intCnt = intCntRow + 1 To dgvReplaceValueList.Rows.Count - 1
                     '設定したい置換項目がすでに入力されているのか
-                    If dgvRelpaceValueList.Rows(lngCntRow).Cells("ReplaceText").Value.ToString = _
-                        dgvRelpaceValueList.Rows(lngCnt).Cells("ReplaceText").Value.ToString Then
-                        MessageBox.Show((lngCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceText") & "は、すでに入力されています", "入力エラー")
+                    If dgvReplaceValueList.Rows(intCntRow).Cells("ReplaceText").Value.ToString = _
+                        dgvReplaceValueList.Rows(intCnt).Cells("ReplaceText").Value.ToString Then
+                        MessageBox.Show((intCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceText") & "は、すでに入力されています", "入力エラー")
                         Exit Function
                     End If
                 Next
@@ -466,11 +466,11 @@ Public Class frmSetReplaceValue
                 ' A repeated variable only asks for confirmation, so the user may keep it. Each
                 ' later match prompts again: three rows with the same variable raise three prompts
                 ' (1-2, 1-3, 2-3).
-                For lngCnt = lngCntRow + 1 To dgvRelpaceValueList.Rows.Count - 1
+                For intCnt = intCntRow + 1 To dgvReplaceValueList.Rows.Count - 1
                     '設定したい置換値がすでに入力されているのか
-                    If dgvRelpaceValueList.Rows(lngCntRow).Cells("ReplaceVariable").Value.ToString = _
-                        dgvRelpaceValueList.Rows(lngCnt).Cells("ReplaceVariable").Value.ToString Then
-                        If clsCommon.MsgBoxConfirm(clsCommon.emMode.Normal, (lngCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceVariable") & "データは、すでに入力されています。" & vbCrLf & _
+                    If dgvReplaceValueList.Rows(intCntRow).Cells("ReplaceVariable").Value.ToString = _
+                        dgvReplaceValueList.Rows(intCnt).Cells("ReplaceVariable").Value.ToString Then
+                        If clsCommon.MsgBoxConfirm(clsCommon.emMode.Normal, (intCntRow + 1).ToString & "行目の" & Localize.Item("dgvRelplaceVariable") & "データは、すでに入力されています。" & vbCrLf & _
                                                 "同一の値が登録されている場合、取り込み時に意図しないデータが登録される可能性があります。", True) = False Then
                             Exit Function
                         End If

@@ -118,13 +118,13 @@ Public Class frmSettingShapeNoDisp
             Throw New Exception(String.Format("予期せぬエラーが発生しました。期待するデータが見つかりませんでした。 ShapeId={0}, CustomDataName={1}", ht("ShapeId"), ht("CustomDataName")))
         End If
 
-        Dim nLen As Integer
-        nLen = CInt(dt.Rows(0)("Length"))
-        Dim nLen2 As Integer = CInt(uctZeroPaddingLength.txtValue.Text)
+        Dim nMaxLen As Integer
+        nMaxLen = CInt(dt.Rows(0)("Length"))
+        Dim nInputLen As Integer = CInt(uctZeroPaddingLength.txtValue.Text)
         ' The upper bound is the defined Length of bp_ShapeNumber on the first shape. With a
         ' Length of 6, the accepted range is 2 to 6.
-        If nLen2 < MIN_INPUT_LENGTH OrElse nLen2 > nLen Then
-            errMsg = String.Format("{0}は{1}～{2}の範囲で入力して下さい", uctZeroPaddingLength.lblName.Text, MIN_INPUT_LENGTH, nLen)
+        If nInputLen < MIN_INPUT_LENGTH OrElse nInputLen > nMaxLen Then
+            errMsg = String.Format("{0}は{1}～{2}の範囲で入力して下さい", uctZeroPaddingLength.lblName.Text, MIN_INPUT_LENGTH, nMaxLen)
             Call clsCommon.MsgBoxCmn(clsCommon.emMesKind.Warn, errMsg, Nothing)
             Return False
         End If

@@ -120,7 +120,7 @@ Public Class frmShapeItem
         uctItemType.Enabled = False
         clsFormControlAdmin.EditItem.ItemType.setDropDown(uctItemType.ddlValue, ItemData("Type").ToString, False)
         chkNecessary.Enabled = False
-        chkNecessary.Checked = clsFormControlAdmin.EditItem.InputType.isIncludeInputType(ItemData("InputCondition").ToString, CStr(1))
+        chkNecessary.Checked = clsFormControlAdmin.EditItem.InputType.isIncludeInputType(ItemData("InputCondition").ToString, clsTableItem.InputType.TYPE_NECESSARY)
         uctInputType.Enabled = False
         clsFormControlAdmin.EditItem.InputType.setDropDown(uctInputType.ddlValue, ItemData("InputCondition").ToString)
         uctInputLength.txtValue.Text = ItemData("Length").ToString
@@ -260,7 +260,7 @@ Public Class frmShapeItem
 
         ' The delete above runs for every type, so for any other type the saved cross-matrix rows
         ' are cleared and nothing is inserted.
-        If ItemData("Type").ToString = 102 Then
+        If ItemData("Type").ToString = clsTableItem.ItemType.TYPE_EXT_CROSSMATRIX Then
             'クロスマトリックスデータ登録
             For Each r As DataRow In Me.EditCrossMatrixData.Rows
                 htParam.Clear()

@@ -46,10 +46,10 @@ Public Class frmShapeList
             ' menu and cannot be edited from here.
             If Not drNode Is Nothing AndAlso drNode.Table.Columns.Contains("Type") Then
 
-                Dim blTyoe As String = drNode.Item("Type").ToString
+                Dim strType As String = drNode.Item("Type").ToString
 
                 '設定項目のコンテキストメニュー
-                If blTyoe = CStr(FieldType.Tab) OrElse blTyoe = CStr(FieldType.ExtClass) Then
+                If strType = CStr(FieldType.Tab) OrElse strType = CStr(FieldType.ExtClass) Then
                     ' Tab and ExtClass rows open the tab and extension class editor. Every other
                     ' typed row opens the item editor.
                     trvShapeItem.ContextMenuStrip = cmsTabAndExtClass
@@ -147,9 +147,8 @@ Public Class frmShapeList
         Dim dtGroupShape As DataTable = clsSQLExec.Query.getGroupShape(Nothing)     '図形/グループテーブル
         Dim dtGroupShapeList As DataTable = clsSQLExec.Query.getGroupShapeList(Nothing)     '図形/グループに設定されている図形リスト
         Dim dtItemData As DataTable = getItemData()
-        Dim objTreeView As TreeView = Me.trvShapeItem
 
-        With objTreeView
+        With Me.trvShapeItem
             .Nodes.Clear()
 
             '図形/グループテーブル読込、TreeNode追加

@@ -19,9 +19,9 @@ Public Class DatabaseTests
         Dim drLast As DataRow = dtTypes.Rows(dtTypes.Rows.Count - 1)
         frm.cmbDiagramType.SelectedValue = drLast("Id")
         frm.cmdLoadDefault.PerformClick()
-        Assert.Equal(drLast("SystemDefaultPalette").ToString, frm.txtPaleltteName.Text)
+        Assert.Equal(drLast("SystemDefaultPalette").ToString, frm.txtPaletteName.Text)
 
-        frm.txtPaleltteName.Text = "MyCollection.MySubject"
+        frm.txtPaletteName.Text = "MyCollection.MySubject"
         frm.cmdOK.PerformClick()
         Assert.Contains("図形タイプ" & vbTab & ":　" & drLast("Name").ToString & vbCrLf, AppHarness.Messages.Last)
         Assert.Contains("MyCollection.MySubject", AppHarness.Messages.Last)
@@ -36,7 +36,7 @@ Public Class DatabaseTests
         Dim strId As String = frm.cmbDiagramType.SelectedValue.ToString
         Dim strBefore As String = AppHarness.Query("SELECT DefaultPalette FROM DiagramType WHERE Id = " & strId).Rows(0)(0)
         For Each strBad As String In {"OnlyOnePart", "A.B.C", "Bad*Name.Subject"}
-            frm.txtPaleltteName.Text = strBad
+            frm.txtPaletteName.Text = strBad
             frm.cmdOK.PerformClick()
             Assert.True(frm.Visible)
             Assert.Equal(strBefore, AppHarness.Query("SELECT DefaultPalette FROM DiagramType WHERE Id = " & strId).Rows(0)(0))
@@ -44,7 +44,7 @@ Public Class DatabaseTests
         Assert.Contains("サブジェクト", AppHarness.Messages(0))
         Assert.Contains("不正", AppHarness.Messages(2))
 
-        frm.txtPaleltteName.Text = ""
+        frm.txtPaletteName.Text = ""
         frm.cmdOK.PerformClick()
         Assert.Equal("", AppHarness.Query("SELECT DefaultPalette FROM DiagramType WHERE Id = " & strId).Rows(0)(0))
     End Sub

@@ -92,7 +92,7 @@ Public Class ReportTests
         Dim strNames As String = Nothing, strShown As String = Nothing
         AppHarness.OnDialog(Of frmSetReplaceValue)(
             Sub(f)
-                Dim dgv As DataGridView = f.dgvRelpaceValueList
+                Dim dgv As DataGridView = f.dgvReplaceValueList
                 AppHarness.WaitUntil(Function() dgv.Rows.Count = 3)
                 ' each row shows its setting's name, also when its choice is opened; the user picks あり for 毎日
                 Dim intCol As Integer = dgv.Columns.Cast(Of DataGridViewColumn).First(Function(c) TypeOf c Is DataGridViewComboBoxColumn AndAlso c.DataPropertyName = "ReplaceVariable").Index
@@ -217,8 +217,8 @@ Public Class ReportTests
         AppHarness.StartFresh("BPR")
         Dim frm As New frmSetReplaceValue With {.paraGroupID = "2", .paraCustomDataName = "bp_UserDefine200101000002", .paraVarious = "01", .paraReplaceValue = ""}
         frm.Show()
-        AppHarness.WaitUntil(Function() frm.dgvRelpaceValueList.DataSource IsNot Nothing)
-        Dim dt As DataTable = frm.dgvRelpaceValueList.DataSource
+        AppHarness.WaitUntil(Function() frm.dgvReplaceValueList.DataSource IsNot Nothing)
+        Dim dt As DataTable = frm.dgvReplaceValueList.DataSource
 
         frm.cmdOK.PerformClick()
         Assert.Equal("置換値が未入力です", AppHarness.Messages.Last)
