@@ -154,7 +154,7 @@ Public Class frmDictionaryExport
             dtConfigItem = clsDictionaryExcelFile.ConfigItem.getConfigItemTable
 
             'ConfigItemシート－データ出力
-            iRow = 1
+            iRow = clsDictionaryExcelFile.ConfigItem.DATA_START_ROWNO
             For Each drItem As DataRow In dtConfigItem.Rows
                 ' Every cell is written as text; ToString on DBNull gives an empty string.
                 aryDataValues = Array.ConvertAll(drItem.ItemArray, Function(obj) obj.ToString())
@@ -190,7 +190,7 @@ Public Class frmDictionaryExport
                         objExcelBook.SetRangeArray(strShapeName, iRow, 1, aryDataValues.Length, aryDataValues)
 
                         'データ出力
-                        iRow = 2
+                        iRow = clsDictionaryExcelFile.Template.DATA_START_ROWNO
                         For Each drDicdat As DataRow In dtDictionaryData.Rows
                             aryDataValues = Array.ConvertAll(drDicdat.ItemArray, Function(obj) obj.ToString())
                             objExcelBook.SetRangeArray(strShapeName, iRow, 1, aryDataValues.Length, aryDataValues)

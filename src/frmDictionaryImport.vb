@@ -118,10 +118,10 @@ Public Class frmDictionaryImport
             End If
             Dim MaxRow As Integer = clsbook.GetLastCellRow("DicConfigItem")
             ConfigItemData = clsbook.GetRangeDataTable("DicConfigItem", _
-                                                       1, _
+                                                       clsDictionaryExcelFile.ConfigItem.DATA_START_ROWNO, _
                                                        1, _
                                                        MaxRow, _
-                                                       7, _
+                                                       clsDictionaryExcelFile.ConfigItem.DATA_LAST_COLNO, _
                                                        False, "C")
             setSelectImportShapeList(ConfigItemData, clsbook)
             blRet = True
@@ -211,10 +211,10 @@ Public Class frmDictionaryImport
             objExcelBook.Open(p_strImportFileName, False, False, True)
             MaxRow = objExcelBook.GetLastCellRow("DicConfigItem")
             ConfigItemData = objExcelBook.GetRangeDataTable("DicConfigItem", _
-                                                   1, _
+                                                   clsDictionaryExcelFile.ConfigItem.DATA_START_ROWNO, _
                                                    1, _
                                                    MaxRow, _
-                                                   7, _
+                                                   clsDictionaryExcelFile.ConfigItem.DATA_LAST_COLNO, _
                                                    False, "C")
 
             With ClstSelectImportShape
@@ -232,7 +232,7 @@ Public Class frmDictionaryImport
                     ' Shape sheets are read from row 2, across as many columns as the shape has
                     ' config rows.
                     dt = objExcelBook.GetRangeDataTable(strDispName, _
-                                               2, _
+                                               clsDictionaryExcelFile.Template.DATA_START_ROWNO, _
                                                1, _
                                                MaxRow, _
                                                rows.Length, False, "C")
@@ -389,7 +389,7 @@ Public Class frmDictionaryImport
         Dim strColName As String
         ' Data starts on sheet row 2, so rowExcel tracks the sheet row of drExcel and error marks
         ' land on the right cell. The column is the item's C3 number.
-        Dim rowExcel As Integer = 2
+        Dim rowExcel As Integer = clsDictionaryExcelFile.Template.DATA_START_ROWNO
         Dim strErrorMsg As String = ""
         Dim strValue As String
         Dim intCustomRow As Integer
