@@ -81,6 +81,7 @@ Public Class uctItemDataList
     ''' </summary>
     Private Sub tsmDataListDel_Click(sender As Object, e As EventArgs) Handles tsmDataListDel.Click
         If dgvItemList.CurrentRow Is Nothing Then Return
+        dgvItemList.EndEdit()
         CType(dgvItemList.CurrentRow.DataBoundItem, DataRowView).Row.Delete()
     End Sub
 
@@ -97,6 +98,7 @@ Public Class uctItemDataList
     ''' </summary>
     Private Sub moveRow(ByVal p_intStep As Integer)
         If dgvItemList.CurrentRow Is Nothing Then Return
+        dgvItemList.EndEdit()
         Dim intFrom As Integer = dgvItemList.CurrentRow.Index
         Dim intTo As Integer = intFrom + p_intStep
         If intTo < 0 OrElse intTo >= dgvItemList.Rows.Count Then Return

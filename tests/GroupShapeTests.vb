@@ -93,6 +93,7 @@ Public Class GroupShapeTests
                 f.uctItemAttribute.optHide.Checked = True
                 f.uctInputLength.txtValue.Text = "4"
                 f.uctItemDataList.dgvItemList.CurrentCell = f.uctItemDataList.dgvItemList.Rows(0).Cells("Value")
+                f.uctItemDataList.dgvItemList.BeginEdit(True)
                 f.uctItemDataList.tsmDataListDel.PerformClick()
                 f.cmdOk.PerformClick()
             End Sub)
